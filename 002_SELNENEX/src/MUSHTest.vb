@@ -1,0 +1,6 @@
+''' <summary>
+''' Has no behaviour beyond its designer layout.
+''' </summary>
+Friend Class MUSHTest
+
+End Class
