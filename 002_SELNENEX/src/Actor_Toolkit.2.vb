@@ -29,6 +29,11 @@ Partial Public Class Actor_Toolkit
     Private _pendingStage As Object
     Private _pendingAgent As Form3Agent
 
+    Public Sub New()
+        InitializeComponent()
+        _runner = New ScriptRunner()
+    End Sub
+
     Public Function GetSelectedAgentScriptName() As String
         Try
             Dim toolkit = Form3Agent.Instance
@@ -378,7 +383,7 @@ Partial Public Class Actor_Toolkit
         )
         End Try
     End Sub
-    Private Sub Actor_Toolkit_Load(sender As System.Object, e As System.EventArgs)
+    Private Sub Actor_Toolkit_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' This runs first so the settings read below already hold the upgraded values.
         Me.UpgradeSettingsIfNeeded()
 
@@ -401,7 +406,7 @@ Partial Public Class Actor_Toolkit
         Try
             ' If creation or connection fails, the error is ignored and MyAgent may be Nothing or
             ' not connected.
-            MyAgent = CType(Activator.CreateInstance(Type.GetTypeFromCLSID(New Guid("D45FD31B-5C6E-11D1-9EC1-00C04FD7081F"))), AgentObjects.Agent)
+            MyAgent = New AgentObjects.Agent
             MyAgent.Connected = True
         Catch
         End Try

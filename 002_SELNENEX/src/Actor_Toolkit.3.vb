@@ -68,7 +68,7 @@ Partial Public Class Actor_Toolkit
                 _agentForm.Show()
             Case "MACE (Module)"
                 Try
-                    Dim MACEApp As New MACETest
+                    Dim MACEApp As New MUSHTest
                     MACEApp.MdiParent = Me
                     MACEApp.Show()
 
@@ -83,7 +83,7 @@ Partial Public Class Actor_Toolkit
             Case "Sing"
                 OpenChildForm(Of SingAgent)()
             Case "Properties Viewer             1"
-                OpenChildForm(Of PropertiesViewerAgent)()
+                OpenChildForm(Of AgentPreviewForm)()
             Case "Character Size             1"
                 OpenChildForm(Of CharacterSizeAgent)()
             Case "Table Generator        1"
@@ -457,7 +457,7 @@ Partial Public Class Actor_Toolkit
 
 
     ' Launch Properties Viewer in MDI and open Act
-    Private Sub InPropertiesViewerToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub InPropertiesViewerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
         ' Ensure instance not disposed
         If Form2.IsDisposed Then Form2.Dispose()
 
@@ -476,7 +476,7 @@ Partial Public Class Actor_Toolkit
     End Sub
 
 
-    Private Sub InDecompilerToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub InDecompilerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem2.Click
         ' Ensure instance not disposed
         If Form1.IsDisposed Then Form1.Dispose()
 
@@ -495,7 +495,7 @@ Partial Public Class Actor_Toolkit
     End Sub
 
 
-    Private Sub AsPetToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    Private Sub AsPetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
         Try
             Dim PetForm As New PetForm
             PetForm.ShowInTaskbar = True

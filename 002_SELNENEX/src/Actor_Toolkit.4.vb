@@ -9,6 +9,9 @@ Partial Public Class Actor_Toolkit
     <System.Runtime.InteropServices.DllImport("user32.dll", SetLastError:=True)>
     Private Shared Function UnregisterHotKey(hWnd As IntPtr, id As Integer) As Boolean
     End Function
+    <System.Runtime.InteropServices.DllImport("user32.dll", SetLastError:=True)>
+    Private Shared Function RegisterHotKey(hWnd As IntPtr, id As Integer, fsModifiers As UInteger, vk As UInteger) As Boolean
+    End Function
     ' ── Script UI (MDI child) ─────────────────────────────────────────────
     ''' <summary>
     ''' True only while code replaces the editor text.
@@ -595,7 +598,7 @@ Partial Public Class Actor_Toolkit
             btn.PerformClick()
         End If
     End Sub
-    Private Sub Actor_Toolkit_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub Actor_Toolkit_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Only do the full shutdown once
         If _closing Then Exit Sub
 

@@ -30,6 +30,17 @@ Partial Public Class Actor_Toolkit
         End If
     End Sub
 
+    ''' <summary>
+    ''' Runs on every change of the editor: marks the script changed and shows the caret's line
+    ''' and the number of lines in the status bar.
+    ''' </summary>
+    Private Sub UpdateTitleCounts()
+        MarkScriptDirty()
+        Dim text As String = _scriptForm.TextBox1.Text
+        Dim caret As Integer = Math.Min(_scriptForm.TextBox1.SelectionStart, text.Length)
+        ToolStripStatusLabel2.Text = text.Substring(0, caret).Split(ControlChars.Lf).Length & " of " & text.Split(ControlChars.Lf).Length
+    End Sub
+
     Private Sub ToolStripButton10_Click(sender As Object, e As EventArgs) Handles ToolStripButton10.Click
         Try
             _runner.Stop()
@@ -558,7 +569,7 @@ Public Class MashScriptConverter
         Dim bgMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^BGColor\s+""(?<color>[^""]+)""$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If bgMatch.Success Then
@@ -569,7 +580,7 @@ Public Class MashScriptConverter
         If System.Text.RegularExpressions.Regex.IsMatch(
         line,
         "^WaitFor\s+Req$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     ) Then
             Return ""
         End If
@@ -579,14 +590,14 @@ Public Class MashScriptConverter
         line,
         "^Set\s+Req\s*=\s*",
         "",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     ).Trim()
 
         ' Andy.Width = 50
         Dim widthMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Width\s*=\s*(?<value>\d+)$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If widthMatch.Success Then
@@ -607,7 +618,7 @@ Public Class MashScriptConverter
         Dim heightMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Height\s*=\s*(?<value>\d+)$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If heightMatch.Success Then
@@ -632,7 +643,7 @@ Public Class MashScriptConverter
         Dim ttsMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.TTSModeID\s*=\s*""(?<guid>[^""]+)""$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If ttsMatch.Success Then
@@ -643,7 +654,7 @@ Public Class MashScriptConverter
         Dim moveMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.MoveTo\s+(?<x>-?\d+)\s*,\s*(?<y>-?\d+)$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If moveMatch.Success Then
@@ -656,7 +667,7 @@ Public Class MashScriptConverter
         Dim showMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Show(?:\(\))?$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If showMatch.Success Then
@@ -666,7 +677,7 @@ Public Class MashScriptConverter
         Dim hideMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Hide(?:\(\))?$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If hideMatch.Success Then
@@ -677,7 +688,7 @@ Public Class MashScriptConverter
         Dim playMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Play\s+""(?<anim>[^""]+)""$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If playMatch.Success Then
@@ -688,7 +699,7 @@ Public Class MashScriptConverter
         Dim playFuncMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Play\(""(?<anim>[^""]+)""\)$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If playFuncMatch.Success Then
@@ -700,7 +711,7 @@ Public Class MashScriptConverter
         Dim speakMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Speak\s+""(?<text>.*)""$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If speakMatch.Success Then
@@ -711,7 +722,7 @@ Public Class MashScriptConverter
         Dim speakFuncMatch = System.Text.RegularExpressions.Regex.Match(
         line,
         "^(?<char>\w+)\.Speak\(""(?<text>.*)""\)$",
-        Text.RegularExpressions.RegexOptions.IgnoreCase
+        System.Text.RegularExpressions.RegexOptions.IgnoreCase
     )
 
         If speakFuncMatch.Success Then

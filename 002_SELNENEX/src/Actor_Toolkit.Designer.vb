@@ -657,7 +657,7 @@ Partial Class Actor_Toolkit
         Me.lstTools.ForeColor = System.Drawing.SystemColors.Window
         Me.lstTools.FormattingEnabled = True
         Me.lstTools.ItemHeight = 15
-        Me.lstTools.Items.AddRange(New Object() {"SELNENEX", "---------------------------------------------------", "Microsoft Actor", "---------------------------------------------------", "Main", "Properties Viewer", "Decompiler", "Table Generator", "Desktop Actor", "Word Balloon Testkit", "Character Size", "Download Actors...", "---------------------------------------------------", "Microsoft Agent", "---------------------------------------------------", "Main ", "Map Text", "Speak Wave", "Sing", "TTS Engines", "MACE (Module)", "Character Size             1", "Decompiler (Module)", "Properties Viewer             1", "Table Generator        1", "Download Agents...", "---------------------------------------------------", "Miscellaneous", "---------------------------------------------------", "Background", "Sound Effects", "Screen Effects", "Script", "Show Guide", "Settings", "Modules"})
+        Me.lstTools.Items.AddRange(New Object() {"SELNENEX", "---------------------------------------------------", "Microsoft Actor", "---------------------------------------------------", "Main", "Properties Viewer", "Decompiler", "Table Generator", "Desktop Actor", "Word Balloon Testkit", "Character Size", "Download Actors...", "---------------------------------------------------", "Microsoft Agent", "---------------------------------------------------", "Main (Agent)", "Map Text", "Speak Wave", "Sing", "TTS Engines", "MACE (Module)", "Character Size             1", "Decompiler (Module)", "Properties Viewer             1", "Table Generator        1", "Download Agents...", "---------------------------------------------------", "Miscellaneous", "---------------------------------------------------", "Background", "Sound Effects", "Screen Effects", "Script", "Show Guide", "Settings", "Modules"})
         Me.lstTools.Location = New System.Drawing.Point(0, 0)
         Me.lstTools.Name = "lstTools"
         Me.lstTools.Size = New System.Drawing.Size(140, 593)
@@ -740,4 +740,42 @@ Partial Class Actor_Toolkit
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LoadToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ScriptToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FindAndReplaceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PlayScriptToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StopScriptToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents WindowsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CascadeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileVerticalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileHorizontalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SearchToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PropertiesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton6 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton7 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BtnPlayScript As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BtnStopScript As System.Windows.Forms.ToolStripButton
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents OpenFileDialog3 As System.Windows.Forms.OpenFileDialog
 End Class

@@ -1162,7 +1162,7 @@ Public Class Form3Agent
     ''' </summary>
     Private Sub EnsureAgentConnected()
         If MyAgent Is Nothing Then
-            MyAgent = CType(Activator.CreateInstance(System.Type.GetTypeFromCLSID(New Guid("D45FD31B-5C6E-11D1-9EC1-00C04FD7081F"))), AgentObjects.Agent)
+            MyAgent = New AgentObjects.Agent
             MyAgent.Connected = True
         End If
     End Sub

@@ -62,7 +62,7 @@ Public Class StartupWindow
                 Exit Sub
             End If
 
-            Dim yourFormInstance As New MACETest()
+            Dim yourFormInstance As New MUSHTest()
             yourFormInstance.MdiParent = My.Forms.Actor_Toolkit
             yourFormInstance.Show()
 
@@ -342,12 +342,12 @@ Public Class StartupWindow
     Private Sub PictureBox8_DoubleClick(sender As Object, e As EventArgs) Handles PictureBox8.DoubleClick
         ' The viewer is opened before this window closes, and the same order holds in all tile
         ' handlers.
-        My.Forms.Actor_Toolkit.OpenChildForm(Of PropertiesViewerAgent)()
+        My.Forms.Actor_Toolkit.OpenChildForm(Of AgentPreviewForm)()
         Me.Close()
     End Sub
 
     Private Sub FrontierLabelControl8_DoubleClick(sender As Object, e As EventArgs) Handles FrontierLabelControl8.DoubleClick
-        My.Forms.Actor_Toolkit.OpenChildForm(Of PropertiesViewerAgent)()
+        My.Forms.Actor_Toolkit.OpenChildForm(Of AgentPreviewForm)()
         Me.Close()
 
     End Sub
