@@ -71,11 +71,11 @@ Public Class ActorStage
     End Sub
 
     Private Sub Slot_UserMoved(slot As ActorSlotForm)
-        If AppendScriptLine Is Nothing OrElse ShouldRecord Is Nothing OrElse Not ShouldRecord() Then Return
+        If AppendScriptLine Is Nothing OrElse ShouldRecord Is Nothing OrElse Not ShouldRecord.Invoke() Then Return
         Dim id = _slots.First(Function(kv) kv.Value Is slot).Key
         For Each kv In _aliases
             If kv.Value = id Then
-                AppendScriptLine("Actor_" & kv.Key & ".MoveTo(" & slot.Left & ", " & slot.Top & ")")
+                AppendScriptLine.Invoke("Actor_" & kv.Key & ".MoveTo(" & slot.Left & ", " & slot.Top & ")")
                 Exit For
             End If
         Next

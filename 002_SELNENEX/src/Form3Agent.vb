@@ -2525,7 +2525,7 @@ Public Class Form3Agent
     ''' SELNENEX.Choose in that order, case-insensitively. Other SELNENEX.* calls stay as text. Null or
     ''' empty input is returned as is.
     ''' </summary>
-    Private Shared Function ExpandSelnenexFunctions(text As String) As String
+    Friend Shared Function ExpandSelnenexFunctions(text As String) As String
         If String.IsNullOrEmpty(text) Then Return text
 
         ' SELNENEX.Random(a,b)
@@ -2597,7 +2597,7 @@ Public Class Form3Agent
     ''' Handles whole-line SELNENEX commands. A SetVar or StartProcess line returns True even when its
     ''' arguments are missing, so the line counts as handled.
     ''' </summary>
-    Private Shared Function TryHandleSelnenexCommandLine(line As String) As Boolean
+    Friend Shared Function TryHandleSelnenexCommandLine(line As String) As Boolean
         If String.IsNullOrWhiteSpace(line) Then Return False
 
         ' SELNENEX.SetVar("name", "value")

@@ -17,6 +17,16 @@ Namespace My
             End Get
         End Property
 
+        'Mono saves a setting still at its default, read or not, as an empty value, which reads back
+        'as "" or Color.Empty; giving each default as a value makes Save write it.
+        Public Overrides Sub Save()
+            For Each v As Global.System.Configuration.SettingsPropertyValue In PropertyValues
+                Dim value As Object = v.PropertyValue
+                If v.UsingDefaultValue Then v.PropertyValue = value
+            Next
+            MyBase.Save()
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(),
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),
          Global.System.Configuration.DefaultSettingValueAttribute("True")>

@@ -1,0 +1,22 @@
+''' <summary>
+''' The "Table Generator" window of the tools list. It only opens.
+''' </summary>
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Public Class AgentpediaTableAgent
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'AgentpediaTableAgent
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(320, 240)
+        Me.Name = "AgentpediaTableAgent"
+        Me.Text = "Table Generator"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class

@@ -1,0 +1,1 @@
+Public Class BackgroundWindow : Inherits Form : End Class

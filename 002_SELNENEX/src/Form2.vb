@@ -1,0 +1,13 @@
+''' <summary>
+''' The actor Properties Viewer: an actor file loaded into FrontierActorControl1, whose properties
+''' the grid shows.
+''' </summary>
+Public Class Form2
+
+    Public Sub OpenAndLoadAct()
+        If OpenFileDialog1.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+        FrontierActorControl1.SourceFile = OpenFileDialog1.FileName
+        PropertyGrid1.SelectedObject = FrontierActorControl1
+    End Sub
+
+End Class

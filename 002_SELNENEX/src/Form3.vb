@@ -1,0 +1,60 @@
+Imports System.IO
+
+''' <summary>
+''' The Microsoft Actor "Main" window: the actor files of ACTORS\ (the folder the stage loads
+''' from), a text box, and Show, Hide and Speak buttons that act through the stage and, while the
+''' stage records, write the matching Actor_ script line.
+''' </summary>
+Public Class Form3
+
+    Private _stage As ActorStage
+
+    Public Sub AttachStage(stage As ActorStage)
+        _stage = stage
+    End Sub
+
+    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim actorsFolder As String = Path.Combine(Application.StartupPath, "ACTORS")
+        If Not Directory.Exists(actorsFolder) Then Exit Sub
+        For Each f In Directory.GetFiles(actorsFolder)
+            Dim ext As String = Path.GetExtension(f).ToLowerInvariant()
+            Dim alias1 As String = Path.GetFileNameWithoutExtension(f)
+            If (ext = ".act" OrElse ext = ".ani") AndAlso Not ActorListBox.Items.Contains(alias1) Then
+                ActorListBox.Items.Add(alias1)
+            End If
+        Next
+    End Sub
+
+    Private Sub Record(alias1 As String, body As String)
+        If _stage.ShouldRecord.Invoke() Then _stage.AppendScriptLine.Invoke("Actor_" & alias1 & "." & body)
+    End Sub
+
+    Private Sub ShowButton_Click(sender As Object, e As EventArgs) Handles ShowButton.Click
+        Dim alias1 = TryCast(ActorListBox.SelectedItem, String)
+        If alias1 Is Nothing Then Exit Sub
+        Record(alias1, "Show()")
+        _stage.EnsureActorLoaded(alias1)
+        Dim slot = _stage.Resolve(alias1)
+        If Not slot.Visible Then slot.Show()
+        slot.ActorControl.ShowActor()
+    End Sub
+
+    Private Sub HideButton_Click(sender As Object, e As EventArgs) Handles HideButton.Click
+        Dim alias1 = TryCast(ActorListBox.SelectedItem, String)
+        If alias1 Is Nothing Then Exit Sub
+        Record(alias1, "Hide()")
+        _stage.EnsureActorLoaded(alias1)
+        _stage.Resolve(alias1).ActorControl.HideActor()
+    End Sub
+
+    Private Sub SpeakButton_Click(sender As Object, e As EventArgs) Handles SpeakButton.Click
+        Dim alias1 = TryCast(ActorListBox.SelectedItem, String)
+        If alias1 Is Nothing Then Exit Sub
+        Record(alias1, "Speak(""" & SpeakTextBox.Text.Replace("""", """""") & """)")
+        _stage.EnsureActorLoaded(alias1)
+        Dim slot = _stage.Resolve(alias1)
+        If Not slot.Visible Then slot.Show()
+        slot.ActorControl.Speak(SpeakTextBox.Text, 5000)
+    End Sub
+
+End Class

@@ -1,0 +1,48 @@
+Imports System.IO
+
+''' <summary>
+''' The "Script" window: the script editor, the Record switch that the Agent window and the actor
+''' stage read before writing the lines the user acts out, and the backup copy of the script kept
+''' in the recovery folder.
+''' </summary>
+Public Class ScriptForm
+
+    Private Shared ReadOnly RecoveryFolder As String = Path.Combine(
+        Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData),
+        "SELNENEX",
+        "Recovery")
+
+    ' One backup file per run of the program, named after the time the process started.
+    Private Shared ReadOnly BackupFile As String = Path.Combine(
+        RecoveryFolder,
+        "Script " & Process.GetCurrentProcess().StartTime.ToString("yyyy-MM-dd HH-mm-ss") & ".ats")
+
+    Public ReadOnly Property RecordEnabled As Boolean
+        Get
+            Return RecordCheckBox.Checked
+        End Get
+    End Property
+
+    Public Sub AppendLine(line As String)
+        TextBox1.AppendText(line & Environment.NewLine)
+        TextBox1.GotoPosition(TextBox1.TextLength)
+    End Sub
+
+    Public Shared Sub OpenRecoveryFolder()
+        Directory.CreateDirectory(RecoveryFolder)
+        Process.Start(RecoveryFolder)
+    End Sub
+
+    ' The backup is written once the text has stopped changing for the timer's interval.
+    Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
+        BackupTimer.Stop()
+        BackupTimer.Start()
+    End Sub
+
+    Private Sub BackupTimer_Tick(sender As Object, e As EventArgs) Handles BackupTimer.Tick
+        BackupTimer.Stop()
+        Directory.CreateDirectory(RecoveryFolder)
+        File.WriteAllText(BackupFile, TextBox1.Text)
+    End Sub
+
+End Class

@@ -1,0 +1,22 @@
+''' <summary>
+''' The "TTS Engines" window of the tools list. It only opens.
+''' </summary>
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Public Class TTSEnginesAgent
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'TTSEnginesAgent
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(320, 240)
+        Me.Name = "TTSEnginesAgent"
+        Me.Text = "TTS Engines"
+        Me.ResumeLayout(False)
+
+    End Sub
+End Class
