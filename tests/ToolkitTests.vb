@@ -1,0 +1,130 @@
+Imports System.IO
+Imports SELNENEX
+
+' The main window as the program starts it: its Load joins the Script, Agent and actor Main
+' windows, the stage and the engine; scripts load, convert, change and save through it.
+Public Class ToolkitTests
+
+    Private Shared Function NewTempFolder() As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "selnenex-toolkit-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' Shows a new main window in a folder prepared as the README's start prepares it (the
+    ''' msagent folders), with the update checker beside the program; returns the dialogs it met.
+    ''' </summary>
+    Private Shared Function StartToolkit(ByRef toolkit As Actor_Toolkit) As List(Of String)
+        Environment.CurrentDirectory = NewTempFolder()
+        Directory.CreateDirectory("msagent")
+        Directory.CreateDirectory(Path.Combine("C:\Windows\msagent", "chars"))
+        Dim checker = Path.Combine(Application.StartupPath, "updatechecker.exe")
+        If Not File.Exists(checker) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "updatechecker.exe"), checker)
+        Dim shown As New Actor_Toolkit()
+        toolkit = shown
+        Return ClosingDialogs(Sub()
+                                  shown.Show()
+                                  PumpUntil(Function() False, 300)
+                              End Sub)
+    End Function
+
+    Private Shared Function Editor(toolkit As Actor_Toolkit) As Control
+        Return toolkit.MdiChildren.OfType(Of ScriptForm)().Single().Controls.Find("TextBox1", True).Single()
+    End Function
+
+    Private Shared Function RecentFiles() As Specialized.StringCollection
+        Dim settings = GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        Return DirectCast(DirectCast(settings, Configuration.ApplicationSettingsBase)("RecentFiles"), Specialized.StringCollection)
+    End Function
+
+    Private Shared Sub CloseToolkit(toolkit As Actor_Toolkit)
+        ' A changed script is not saved: the save prompt is answered No.
+        ClosingDialogs(Sub()
+                           For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                               f.Close()
+                           Next
+                       End Sub, DialogResult.No)
+    End Sub
+
+    <Fact>
+    Public Sub LoadsWithItsScriptAgentAndMainWindowsAStageAndAnEngine()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            Assert.Empty(StartToolkit(toolkit))
+            Dim children = toolkit.MdiChildren
+            Assert.Single(children.OfType(Of ScriptForm)())
+            Assert.Single(children.OfType(Of Form3Agent)())
+            Assert.Single(children.OfType(Of Form3)())
+            For Each field In {"_stage", "_engine", "_runner"}
+                Assert.NotNull(GetType(Actor_Toolkit).GetField(field, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(toolkit))
+            Next
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OpenRecentScriptLoadsAnAtsAndKeepsTheTenNewestRecentFilesFirst()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim files = Enumerable.Range(1, 11).Select(Function(i) Path.Combine(Environment.CurrentDirectory, "script" & i & ".ats")).ToList()
+            For Each f In files
+                File.WriteAllText(f, "Actor_A.Speak(""" & Path.GetFileName(f) & """)")
+                toolkit.OpenRecentScript(f)
+            Next
+
+            Assert.Equal("Actor_A.Speak(""script11.ats"")", Editor(toolkit).Text)
+            Dim recent = RecentFiles()
+            Assert.Equal(10, recent.Count)
+            Assert.Equal(files(10), recent(0))
+            Assert.DoesNotContain(files(0), recent.Cast(Of String)())
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MshScriptLoadsConvertedByTheMashRules()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim msh = Path.Combine(Environment.CurrentDirectory, "old.msh")
+            File.WriteAllLines(msh, {"' a comment", "BGColor ""#ff0000""", "Andy.Width = 50", "Andy.Height = 83",
+                                     "Andy.MoveTo 10, 20", "Set Req = Andy.Play ""Wave""", "WaitFor Req",
+                                     "Andy.Speak ""She said """"hi""""""", "Dim x", "Andy.Dance"})
+            ClosingDialogs(Sub() toolkit.OpenRecentScript(msh))
+
+            Assert.Equal(String.Join(vbLf, {"Background.Color(""Red"")", "Agent_Andy.SetSize(66)", "Agent_Andy.MoveTo(10, 20)",
+                                            "Agent_Andy.Play(""Wave"")", "Agent_Andy.Speak(""She said \""hi\"""")", ""}),
+                         Editor(toolkit).Text.Replace(vbCr, ""))
+            Assert.Equal("Universal Character Scripting Helper - old.ats *", toolkit.Text)
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnEditMarksTheScriptChangedAndSaveWritesIt()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim ats = Path.Combine(Environment.CurrentDirectory, "edit.ats")
+            File.WriteAllText(ats, "Actor_A.Show()")
+            toolkit.OpenRecentScript(ats)
+            Assert.True(toolkit.ConfirmSaveIfNeeded(), "an unchanged script asked to be saved")
+
+            Editor(toolkit).Text = "Actor_A.Show()" & vbLf & "Actor_A.Hide()"
+            Dim status = DirectCast(toolkit.Controls.Find("StatusStrip", False).Single(), StatusStrip)
+            Assert.Equal("1 of 2", status.Items.Find("ToolStripStatusLabel2", False).Single().Text)
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() Assert.False(toolkit.ConfirmSaveIfNeeded())))
+
+            DirectCast(toolkit.MainMenuStrip.Items("FileMenu"), ToolStripMenuItem).DropDownItems("SaveToolStripMenuItem").PerformClick()
+            Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", File.ReadAllText(ats).Replace(vbCr, ""))
+            Assert.True(toolkit.ConfirmSaveIfNeeded(), "a saved script still asked to be saved")
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+End Class
