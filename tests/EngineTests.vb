@@ -100,6 +100,14 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub ACommandThatThrowsStopsTheRunWithAScriptError()
+        Dim stage = NewStage()
+        Dim dialogs = ClosingDialogs(Sub() RunToEnd(stage, "Actor_NoSuchActor.Show()" & vbCrLf & "Actor_" & ActorAlias & ".Show()"))
+        Assert.Equal({"Script error"}, dialogs)
+        Assert.Throws(Of Exception)(Sub() stage.Resolve(ActorAlias))
+    End Sub
+
+    <Fact>
     Public Sub StopEndsARunAtOnce()
         Dim stage = NewStage()
         Try
