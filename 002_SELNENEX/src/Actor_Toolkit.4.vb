@@ -592,11 +592,6 @@ Partial Public Class Actor_Toolkit
             Me.MdiParent.Activate()
         End If
 
-        ' Then click the button
-        Dim btn = TryCast(DirectCast(sender, System.Windows.Forms.ToolStrip).GetItemAt(e.Location), ToolStripButton)
-        If btn IsNot Nothing AndAlso btn.Enabled Then
-            btn.PerformClick()
-        End If
     End Sub
     Private Sub Actor_Toolkit_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Only do the full shutdown once

@@ -30,7 +30,12 @@ Public Class ScriptForm
 
     Public Shared Sub OpenRecoveryFolder()
         Directory.CreateDirectory(RecoveryFolder)
-        Process.Start(RecoveryFolder)
+        ' When the folder can't be opened, its path is shown instead.
+        Try
+            Process.Start(RecoveryFolder)
+        Catch ex As Exception
+            MessageBox.Show("Could not open the recovery folder: " & ex.Message & Environment.NewLine & RecoveryFolder)
+        End Try
     End Sub
 
     ' The backup is written once the text has stopped changing for the timer's interval.
