@@ -692,11 +692,6 @@ Partial Public Class Actor_Toolkit
         If ActiveMdiChild IsNot f Then
             f.Activate()
         End If
-
-        ' Also ensure the parent MDI is activated (helps keep focus predictable)
-        If Me.Focused = False Then
-            Me.Activate()
-        End If
     End Sub
     Private Sub ToolStripButton8_Click(sender As Object, e As EventArgs) Handles ToolStripButton8.Click
         ' Keeps the button's check state matching the panel's visibility.

@@ -610,7 +610,6 @@ Partial Class Actor_Toolkit
         Me.ToolStripDropDownButton2.Size = New System.Drawing.Size(84, 47)
         Me.ToolStripDropDownButton2.Text = "Open ACT..."
         Me.ToolStripDropDownButton2.TextImageRelation = System.Windows.Forms.TextImageRelation.ImageAboveText
-        Me.ToolStripDropDownButton2.Visible = False
         '
         'ToolStripMenuItem1
         '

@@ -30,9 +30,8 @@ Public Class ScriptForm
 
     Public Shared Sub OpenRecoveryFolder()
         Directory.CreateDirectory(RecoveryFolder)
-        ' When the folder can't be opened, its path is shown instead.
         Try
-            Process.Start(RecoveryFolder)
+            Process.Start("explorer.exe", RecoveryFolder)
         Catch ex As Exception
             MessageBox.Show("Could not open the recovery folder: " & ex.Message & Environment.NewLine & RecoveryFolder)
         End Try
