@@ -244,6 +244,7 @@ Partial Public Class Actor_Toolkit
             Next
 
             If String.IsNullOrWhiteSpace(scriptPath) Then Return
+            If scriptPath.EndsWith(".ACS", StringComparison.OrdinalIgnoreCase) Then OpenAgentPreviewForm(scriptPath)
             ' Files that exist but lack the .ats extension, in any case, are ignored.
             If Not scriptPath.EndsWith(".ATS", StringComparison.OrdinalIgnoreCase) Then Return
             Dim scriptText As String = IO.File.ReadAllText(scriptPath, System.Text.Encoding.UTF8)
