@@ -13,6 +13,12 @@ Public Module TestSupport
         Loop While sw.ElapsedMilliseconds < timeoutMs
         Return condition()
     End Function
+
+    Public Function NewTempFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "selnenex-test-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
 End Module
 
 Public Module DialogGuard

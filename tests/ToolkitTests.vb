@@ -5,12 +5,6 @@ Imports SELNENEX
 ' windows, the stage and the engine; scripts load, convert, change and save through it.
 Public Class ToolkitTests
 
-    Private Shared Function NewTempFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "selnenex-toolkit-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>
     ''' Shows a new main window in a folder prepared as the README's start prepares it (the
     ''' msagent folders), with the update checker beside the program; returns the dialogs it met.

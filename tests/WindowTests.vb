@@ -12,12 +12,6 @@ Public Class WindowTests
         Return DirectCast(parent.Controls.Find(name, True).Single(), T)
     End Function
 
-    Private Shared Function NewTempFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "selnenex-windows-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>Speaks "Hello" with the sample character in the Agent window and returns the Script window's text.</summary>
     Private Shared Function ScriptAfterAgentSpeak(recordOn As Boolean) As String
         Dim oldDir = Environment.CurrentDirectory
