@@ -23,31 +23,20 @@ Namespace Global.Shell32
             Me.Path = path
         End Sub
 
-        Private ReadOnly Property IsZip As Boolean
-            Get
-                Return File.Exists(Path)
-            End Get
-        End Property
-
-        ' The zip's entries, or the files under the directory, as paths relative to the folder.
+        ' The zip's entries (SELNENEX lists only a .zip folder's items).
         Public Function Items() As FolderItems
             Dim result As New FolderItems(Me)
-            If IsZip Then
-                Using zip = ZipFile.OpenRead(Path)
-                    result.Names.AddRange(zip.Entries.Select(Function(e) e.FullName))
-                End Using
-            Else
-                result.Names.AddRange(Directory.GetFiles(Path, "*", SearchOption.AllDirectories).Select(Function(f) f.Substring(Path.Length).TrimStart(IO.Path.DirectorySeparatorChar)))
-            End If
+            Using zip = ZipFile.OpenRead(Path)
+                result.Names.AddRange(zip.Entries.Select(Function(e) e.FullName))
+            End Using
             Return result
         End Function
 
-        ' Copies (from a zip: extracts) the items into this folder, keeping their relative paths.
-        ' Existing files are overwritten, as with option 16 ("Yes to all"), the only one callers pass.
+        ' Extracts the items into this folder, keeping their relative paths. Existing files are
+        ' overwritten, as with option 16 ("Yes to all"), the only one callers pass.
         Public Sub CopyHere(vItem As Object, Optional vOptions As Object = Nothing)
             Dim items = CType(vItem, FolderItems)
-            Dim zip = If(items.Source.IsZip, ZipFile.OpenRead(items.Source.Path), Nothing)
-            Try
+            Using zip = ZipFile.OpenRead(items.Source.Path)
                 For Each name In items.Names
                     Dim dest = IO.Path.Combine(Path, name.Replace("\"c, "/"c))
                     If name.EndsWith("/") OrElse name.EndsWith("\") Then
@@ -55,15 +44,9 @@ Namespace Global.Shell32
                         Continue For
                     End If
                     Directory.CreateDirectory(IO.Path.GetDirectoryName(dest))
-                    If zip IsNot Nothing Then
-                        zip.GetEntry(name).ExtractToFile(dest, True)
-                    Else
-                        File.Copy(IO.Path.Combine(items.Source.Path, name), dest, True)
-                    End If
+                    zip.GetEntry(name).ExtractToFile(dest, True)
                 Next
-            Finally
-                If zip IsNot Nothing Then zip.Dispose()
-            End Try
+            End Using
         End Sub
     End Class
 
