@@ -26,11 +26,11 @@ Public Class About
     Private Sub PictureBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox3.Click
         ' A web address opens in the default browser because .NET Framework shell-executes by
         ' default.
-        System.Diagnostics.Process.Start("https://selriro.com")
+        System.Diagnostics.Process.Start("explorer.exe", "https://selriro.com")
     End Sub
 
     Private Sub PictureBox4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox4.Click
-        System.Diagnostics.Process.Start("https://tmafering.nekoweb.org")
+        System.Diagnostics.Process.Start("explorer.exe", "https://tmafering.nekoweb.org")
     End Sub
 
 End Class

@@ -49,7 +49,7 @@ Partial Public Class Actor_Toolkit
                     My.Settings.Save()
                 End If
             Case "Download Agents..."
-                Process.Start("https://selriro.com/search")
+                Process.Start("explorer.exe", "https://selriro.com/search")
             Case "Download Actors..."
                 OpenChildForm(Of ActDownload)()
             Case "Reset Assistant..."
@@ -325,7 +325,7 @@ Partial Public Class Actor_Toolkit
     End Sub
 
     Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
-        Process.Start("https://selriro.com")
+        Process.Start("explorer.exe", "https://selriro.com")
     End Sub
 
     Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs)

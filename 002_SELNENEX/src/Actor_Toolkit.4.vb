@@ -706,11 +706,11 @@ Partial Public Class Actor_Toolkit
     End Sub
 
     Private Sub ForumsToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ForumsToolStripMenuItem.Click
-        System.Diagnostics.Process.Start("https://forums.community.example")
+        System.Diagnostics.Process.Start("explorer.exe", "https://forums.community.example")
     End Sub
 
     Private Sub WikiToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WikiToolStripMenuItem.Click
-        System.Diagnostics.Process.Start("https://wiki.community.example")
+        System.Diagnostics.Process.Start("explorer.exe", "https://wiki.community.example")
     End Sub
 
     Private Sub FrontierPodiumControl1_DoubleClick(sender As Object, e As EventArgs)

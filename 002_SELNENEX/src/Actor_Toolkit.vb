@@ -221,7 +221,7 @@ Partial Public Class Actor_Toolkit
     End Sub
 
     Private Sub SearchToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SearchToolStripMenuItem.Click
-        System.Diagnostics.Process.Start("https://agentcommunity.example")
+        System.Diagnostics.Process.Start("explorer.exe", "https://agentcommunity.example")
     End Sub
 
     Private Sub ShowMdiChildAt(child As Form, pt As Point, Optional sz As Size? = Nothing)

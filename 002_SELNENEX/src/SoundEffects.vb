@@ -282,7 +282,7 @@ Public Class SoundEffects
         )
 
         ' The folder is created first so that Process.Start opens an existing path.
-        Process.Start(CustomSoundsFolder)
+        Process.Start("explorer.exe", CustomSoundsFolder)
     End Sub
 
     Private Sub AddToScriptCstmSounds_Click(
