@@ -465,7 +465,7 @@ Partial Public Class Actor_Toolkit
                                   ' exist before the stage records anything. Nothing is recorded
                                   ' during playback, so played lines are not appended back into
                                   ' the script.
-                                  Return _scriptForm.RecordEnabled AndAlso Not _engine.IsPlaying
+                                  Return _scriptForm.RecordEnabled AndAlso Not _runner.IsPlayingBack
                               End Function
 
         MyForm3 = New Form3()

@@ -557,6 +557,7 @@ Partial Public Class Actor_Toolkit
 
     Private Sub BtnStopScript_Click(sender As Object, e As EventArgs) Handles BtnStopScript.Click
         Try : _runner.Stop() : Catch : End Try
+        DelayTimer.Stop()
         ' Stopping also clears any paused state.
         _scriptPaused = False
         KillAllCylaLia()

@@ -254,6 +254,7 @@ Partial Public Class Actor_Toolkit
             _runner.Stop()
         Catch
         End Try
+        DelayTimer.Stop()
 
         ' The paused flag is cleared and effects are killed even when Stop throws.
         _scriptPaused = False
@@ -383,6 +384,14 @@ Partial Public Class Actor_Toolkit
         Catch ex As Exception
             MsgBox("Microsoft Agent was not detected on this system. Please install Microsoft Agent before proceding.")
         End Try
+    End Sub
+
+    Private Sub RefreshCharacterListActorToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RefreshCharacterListActorToolStripMenuItem.Click
+        If MyForm3 IsNot Nothing AndAlso Not MyForm3.IsDisposed Then MyForm3.RefreshActorList()
+    End Sub
+
+    Private Sub RefreshCharacterListAgentToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RefreshCharacterListAgentToolStripMenuItem.Click
+        If Form3Agent.Instance IsNot Nothing AndAlso Not Form3Agent.Instance.IsDisposed Then Form3Agent.Instance.PopulateCharCombo_NoAutoSelect()
     End Sub
 
     Private Sub CharacterIntrosShowTellToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CharacterIntrosShowTellToolStripMenuItem.Click

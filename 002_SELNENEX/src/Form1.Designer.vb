@@ -25,6 +25,7 @@ Partial Class Form1
         Me.FrontierActorControl1 = New FrontierUtopia.FrontierActorControl()
         Me.ListBox1 = New System.Windows.Forms.ListBox()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
+        Me.OpenButton = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'FrontierActorControl1
@@ -44,6 +45,15 @@ Partial Class Form1
         Me.ListBox1.Size = New System.Drawing.Size(220, 300)
         Me.ListBox1.TabIndex = 1
         '
+        'OpenButton
+        '
+        Me.OpenButton.Location = New System.Drawing.Point(8, 152)
+        Me.OpenButton.Name = "OpenButton"
+        Me.OpenButton.Size = New System.Drawing.Size(90, 23)
+        Me.OpenButton.TabIndex = 2
+        Me.OpenButton.Text = "Open..."
+        Me.OpenButton.UseVisualStyleBackColor = True
+        '
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "Actor files (*.act;*.ani)|*.act;*.ani|All files (*.*)|*.*"
@@ -55,6 +65,7 @@ Partial Class Form1
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(420, 300)
         Me.Controls.Add(Me.FrontierActorControl1)
+        Me.Controls.Add(Me.OpenButton)
         Me.Controls.Add(Me.ListBox1)
         Me.Name = "Form1"
         Me.Text = "Decompiler"
@@ -65,4 +76,5 @@ Partial Class Form1
     Friend WithEvents FrontierActorControl1 As FrontierUtopia.FrontierActorControl
     Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents OpenButton As System.Windows.Forms.Button
 End Class

@@ -17,4 +17,8 @@ Public Class Form1
         Next
     End Sub
 
+    Private Sub OpenButton_Click(sender As Object, e As EventArgs) Handles OpenButton.Click
+        OpenAndDecompileAct()
+    End Sub
+
 End Class

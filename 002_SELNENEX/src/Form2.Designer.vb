@@ -25,6 +25,7 @@ Partial Class Form2
         Me.FrontierActorControl1 = New FrontierUtopia.FrontierActorControl()
         Me.PropertyGrid1 = New System.Windows.Forms.PropertyGrid()
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
+        Me.OpenButton = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'FrontierActorControl1
@@ -43,6 +44,15 @@ Partial Class Form2
         Me.PropertyGrid1.Size = New System.Drawing.Size(260, 320)
         Me.PropertyGrid1.TabIndex = 1
         '
+        'OpenButton
+        '
+        Me.OpenButton.Location = New System.Drawing.Point(8, 152)
+        Me.OpenButton.Name = "OpenButton"
+        Me.OpenButton.Size = New System.Drawing.Size(90, 23)
+        Me.OpenButton.TabIndex = 2
+        Me.OpenButton.Text = "Open..."
+        Me.OpenButton.UseVisualStyleBackColor = True
+        '
         'OpenFileDialog1
         '
         Me.OpenFileDialog1.Filter = "Actor files (*.act;*.ani)|*.act;*.ani|All files (*.*)|*.*"
@@ -54,6 +64,7 @@ Partial Class Form2
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(460, 320)
         Me.Controls.Add(Me.FrontierActorControl1)
+        Me.Controls.Add(Me.OpenButton)
         Me.Controls.Add(Me.PropertyGrid1)
         Me.Name = "Form2"
         Me.Text = "Properties Viewer"
@@ -64,4 +75,5 @@ Partial Class Form2
     Friend WithEvents FrontierActorControl1 As FrontierUtopia.FrontierActorControl
     Friend WithEvents PropertyGrid1 As System.Windows.Forms.PropertyGrid
     Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents OpenButton As System.Windows.Forms.Button
 End Class

@@ -10,4 +10,8 @@ Public Class Form2
         PropertyGrid1.SelectedObject = FrontierActorControl1
     End Sub
 
+    Private Sub OpenButton_Click(sender As Object, e As EventArgs) Handles OpenButton.Click
+        OpenAndLoadAct()
+    End Sub
+
 End Class

@@ -14,6 +14,12 @@ Public Class Form3
     End Sub
 
     Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        RefreshActorList()
+    End Sub
+
+    ''' <summary>Fills the list with the actor files (.act, .ani) of ACTORS\.</summary>
+    Public Sub RefreshActorList()
+        ActorListBox.Items.Clear()
         Dim actorsFolder As String = Path.Combine(Application.StartupPath, "ACTORS")
         If Not Directory.Exists(actorsFolder) Then Exit Sub
         For Each f In Directory.GetFiles(actorsFolder)

@@ -544,7 +544,7 @@ Public Class Form3Agent
         ' name: text boxes get a full edit menu, others a What's This-only menu.
         Dim targets As Control() = {
             Button1, Button2, SpeakBtn, PlayBtn,
-            Button3, Button4, Button5,
+            Button3, Button4, Button5, ThinkBtn,
             WhisperBtn, MonotoneBtn, ShowTellBtn, RefreshCharComboBtn,
             CharComboBox, AnimationComboBox, TextBox1, MoveXComboBox, MoveYComboBox,
             GestureXComboBox, GestureYComboBox,
@@ -600,7 +600,7 @@ Public Class Form3Agent
             Case "ThinkBtn"
                 FrontierTip.Show("Think",
                     "Makes the selected agent think the text in the speak box.",
-                    PlayBtn,
+                    ThinkBtn,
                     BalloonStyle.Square, timeoutMs:=0, closeButton:=False, topMost:=True)
             Case "TextBox1"
                 FrontierTip.Show("Speak box",
@@ -1199,7 +1199,7 @@ Public Class Form3Agent
     ''' the list is empty. It ends with no selection and no current agent, while loaded characters
     ''' stay loaded.
     ''' </summary>
-    Private Sub PopulateCharCombo_NoAutoSelect()
+    Friend Sub PopulateCharCombo_NoAutoSelect()
         ' Load available .acs names into the combo, but do NOT select anything.
         _nameToPath.Clear()
         CharComboBox.Items.Clear()

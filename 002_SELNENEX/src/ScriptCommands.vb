@@ -42,6 +42,7 @@ Public Class SoundEffectCommand
     Public Property FilePath As String
 
     Public Overrides Function Start(stage As ActorStage, engine As ScriptEngine) As Boolean
+        If Not IO.File.Exists(FilePath) Then Throw New IO.FileNotFoundException("Sound file was not found: " & FilePath, FilePath)
         Using player As New SoundPlayer(FilePath)
             player.Play()
         End Using
