@@ -3,7 +3,8 @@ Imports SELNENEX
 
 ' SELNENEX's windows joined as Actor_Toolkit_Load joins them (the Agent window's ScriptUI is the
 ' Script window; the stage records through the Script window's AppendLine and RecordEnabled),
-' plus the Decompiler, the ACS installer and the Script window's recovery backup.
+' plus the Decompiler, the ACS installer, the Script window's recovery backup and the Agent
+' Properties Viewer.
 Public Class WindowTests
 
     Private Shared ReadOnly AgentCharsFolder As String = Path.Combine("C:\Windows\msagent", "chars")
@@ -134,6 +135,29 @@ Public Class WindowTests
             Finally
                 If backup IsNot Nothing Then File.Delete(backup)
             End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesViewerRefusesAFileThatIsNoCharacterAndShowsACharactersBalloon()
+        Dim folder = NewTempFolder()
+        Dim notAChar = Path.Combine(folder, "notachar.acs")
+        File.WriteAllBytes(notAChar, Enumerable.Range(0, 256).Select(Function(b) CByte(b)).ToArray())
+        Dim balloonChar = Path.Combine(folder, "Balloon.acs")
+        File.WriteAllLines(balloonChar, {"Name: Balloon", "BalloonBackColor: &H00FF0000", "BalloonBorderColor: &H000000FF", "BalloonForeColor: &H0000FF00",
+                                         "BalloonFontName: DejaVu Serif", "BalloonFontSize: 14", "BalloonFontBold: True", "BalloonFontUnderline: True"})
+        ' As OpenChildForm opens it; its Open file... button hands the picked file to LoadCharacterProperties.
+        Using viewer As New AgentPreviewForm()
+            viewer.Show()
+            Assert.Equal({"Properties Viewer"}, ClosingDialogs(Sub() viewer.LoadCharacterProperties(notAChar)))
+            Assert.Equal("", Find(Of TextBox)(viewer, "NameTextbox").Text)
+
+            Assert.Empty(ClosingDialogs(Sub() viewer.LoadCharacterProperties(balloonChar)))
+            Dim label = Find(Of Control)(viewer, "BalloonLabel")
+            Assert.Equal(Color.Blue.ToArgb(), label.BackColor.ToArgb())
+            Assert.Equal(Color.Lime.ToArgb(), label.ForeColor.ToArgb())
+            Assert.Equal(Color.Red.ToArgb(), Find(Of FrontierUtopia.FrontierRgnwndControl)(viewer, "FrontierRgnwndControl1").BalloonBorderColor.ToArgb())
+            Assert.Equal(("DejaVu Serif", 14.0F, FontStyle.Bold Or FontStyle.Underline), (label.Font.OriginalFontName, label.Font.Size, label.Font.Style))
         End Using
     End Sub
 End Class

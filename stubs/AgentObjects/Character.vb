@@ -1,6 +1,7 @@
 ' Stand-in for the Microsoft Agent Control 2.0 (AgentObjects): a loaded character. Its .acs file is
 ' plain text of "Key: Value" lines (Name, Description, ExtraData, GUID, Version, TTSModeID, Speed,
-' Pitch, Width, Height, Animations as comma-separated names). A shown character is a small
+' Pitch, Width, Height, Animations as comma-separated names, and the balloon's keys below); a file
+' holding none of these keys is no character and fails to load. A shown character is a small
 ' borderless topmost window with its name (blank placeholder art) and the text it speaks or thinks.
 ' Requests run one after another and end on a UI timer, each raising the Agent's RequestComplete.
 Namespace Global.AgentObjects
@@ -59,17 +60,63 @@ Namespace Global.AgentObjects
         End Sub
     End Class
 
-    ''' <summary>Balloon colours are OLE values (&amp;H00BBGGRR).</summary>
+    ''' <summary>
+    ''' The character's balloon, read from its .acs keys BalloonBackColor, BalloonBorderColor and
+    ''' BalloonForeColor (OLE values, &amp;H00BBGGRR), BalloonFontName, BalloonFontSize and the flags
+    ''' BalloonFontBold, BalloonFontItalic, BalloonFontUnderline, BalloonFontStrikethru (True or False).
+    ''' </summary>
     Public Class AgentCtlBalloon
-        Public ReadOnly Property BackColor As Integer = &HE1FFFF
-        Public ReadOnly Property BorderColor As Integer = 0
-        Public ReadOnly Property ForeColor As Integer = 0
-        Public ReadOnly Property FontName As String = "Microsoft Sans Serif"
-        Public ReadOnly Property FontSize As Single = 10
+        Private ReadOnly _info As Func(Of String, String, String)
+
+        Friend Sub New(info As Func(Of String, String, String))
+            _info = info
+        End Sub
+
+        Public ReadOnly Property BackColor As Integer
+            Get
+                Return CInt(_info("BalloonBackColor", "&HE1FFFF"))
+            End Get
+        End Property
+        Public ReadOnly Property BorderColor As Integer
+            Get
+                Return CInt(_info("BalloonBorderColor", "0"))
+            End Get
+        End Property
+        Public ReadOnly Property ForeColor As Integer
+            Get
+                Return CInt(_info("BalloonForeColor", "0"))
+            End Get
+        End Property
+        Public ReadOnly Property FontName As String
+            Get
+                Return _info("BalloonFontName", "Microsoft Sans Serif")
+            End Get
+        End Property
+        Public ReadOnly Property FontSize As Single
+            Get
+                Return CSng(_info("BalloonFontSize", "10"))
+            End Get
+        End Property
         Public ReadOnly Property FontBold As Boolean
+            Get
+                Return CBool(_info("BalloonFontBold", "False"))
+            End Get
+        End Property
         Public ReadOnly Property FontItalic As Boolean
+            Get
+                Return CBool(_info("BalloonFontItalic", "False"))
+            End Get
+        End Property
         Public ReadOnly Property FontUnderline As Boolean
+            Get
+                Return CBool(_info("BalloonFontUnderline", "False"))
+            End Get
+        End Property
         Public ReadOnly Property FontStrikethru As Boolean
+            Get
+                Return CBool(_info("BalloonFontStrikethru", "False"))
+            End Get
+        End Property
     End Class
 
     Public Class AgentCtlCharacter
@@ -77,6 +124,8 @@ Namespace Global.AgentObjects
 
         Private ReadOnly _agent As Agent
         Private ReadOnly _id As String
+        Private Shared ReadOnly Keys As String() = {"Name", "Description", "ExtraData", "GUID", "Version", "TTSModeID", "Speed", "Pitch", "Width", "Height", "Animations",
+            "BalloonBackColor", "BalloonBorderColor", "BalloonForeColor", "BalloonFontName", "BalloonFontSize", "BalloonFontBold", "BalloonFontItalic", "BalloonFontUnderline", "BalloonFontStrikethru"}
         Private ReadOnly _info As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly _window As CharacterWindow
         Private ReadOnly _queue As New Queue(Of AgentCtlRequest)
@@ -89,6 +138,7 @@ Namespace Global.AgentObjects
                 Dim i = line.IndexOf(":"c)
                 If i > 0 Then _info(line.Substring(0, i).Trim()) = line.Substring(i + 1).Trim()
             Next
+            If Not Keys.Any(AddressOf _info.ContainsKey) Then Throw New IO.InvalidDataException("Not a character file: " & path)
             If Not _info.ContainsKey("Name") Then _info("Name") = IO.Path.GetFileNameWithoutExtension(path)
             _window = New CharacterWindow(Me) With {.Size = New Size(OriginalWidth, OriginalHeight)}
         End Sub
@@ -101,7 +151,7 @@ Namespace Global.AgentObjects
         Public Property IdleOn As Boolean = True Implements IAgentCtlCharacterEx.IdleOn
         Public Property SoundEffectsOn As Boolean = True Implements IAgentCtlCharacterEx.SoundEffectsOn
         Public Property LanguageID As Integer = 1033 Implements IAgentCtlCharacterEx.LanguageID
-        Public ReadOnly Property Balloon As New AgentCtlBalloon Implements IAgentCtlCharacterEx.Balloon
+        Public ReadOnly Property Balloon As New AgentCtlBalloon(AddressOf Info) Implements IAgentCtlCharacterEx.Balloon
 
         Public Property TTSModeID As String Implements IAgentCtlCharacterEx.TTSModeID
             Get
