@@ -1,3 +1,7 @@
+Imports System.IO
+Imports System.Reflection
+Imports SELNENEX
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ' Helpers shared by the tests: every wait is bounded.
@@ -19,22 +23,37 @@ Public Module TestSupport
         IO.Directory.CreateDirectory(folder)
         Return folder
     End Function
+
+    Public Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
+    End Function
 End Module
 
 Public Module DialogGuard
 
     ''' <summary>
-    ''' Runs the action while any modal dialog that opens (a message box) is closed at once, so a
-    ''' test fails instead of hanging; each is answered with the given result. Returns the captions
-    ''' of the dialogs it closed.
+    ''' Runs the action while any modal dialog that opens is answered at once, so a test fails
+    ''' instead of hanging: a file dialog picks fileName (when given) with its Open or Save button,
+    ''' any other dialog (a message box) is closed with the given result. Returns the captions of
+    ''' the dialogs it closed, file dialogs left out.
     ''' </summary>
-    Public Function ClosingDialogs(action As Action, Optional answer As DialogResult = DialogResult.Cancel) As List(Of String)
+    Public Function ClosingDialogs(action As Action, Optional answer As DialogResult = DialogResult.Cancel, Optional fileName As String = Nothing) As List(Of String)
         Dim closed As New List(Of String)
+        Dim picked As New HashSet(Of Form)
         Using t As New Timer() With {.Interval = 100}
             AddHandler t.Tick, Sub()
-                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
-                                       closed.Add(f.Text)
-                                       f.DialogResult = answer
+                                   For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso Not picked.Contains(x)).ToList()
+                                       Dim owner = TryCast(f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f), FileDialog)
+                                       If owner IsNot Nothing AndAlso fileName IsNot Nothing Then
+                                           ' Mono's file dialog: the name typed into its box, then its Open/Save button.
+                                           picked.Add(f)
+                                           Dim field = Function(name As String) GetType(FileDialog).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(owner)
+                                           DirectCast(field("fileNameComboBox"), ComboBox).Text = fileName
+                                           f.BeginInvoke(New Action(AddressOf DirectCast(field("openSaveButton"), Button).PerformClick))
+                                       Else
+                                           closed.Add(f.Text)
+                                           f.DialogResult = answer
+                                       End If
                                    Next
                                End Sub
             t.Start()
@@ -42,4 +61,59 @@ Public Module DialogGuard
         End Using
         Return closed
     End Function
+End Module
+
+' The main window as the program starts it, in a folder prepared as the README's start prepares it.
+Public Module ToolkitSupport
+
+    ''' <summary>
+    ''' Shows a new main window in a new current folder holding the msagent folders, with the
+    ''' update checker beside the program; returns the dialogs it met.
+    ''' </summary>
+    Public Function StartToolkit(ByRef toolkit As Actor_Toolkit) As List(Of String)
+        Environment.CurrentDirectory = NewTempFolder()
+        Directory.CreateDirectory("msagent")
+        Directory.CreateDirectory(Path.Combine("C:\Windows\msagent", "chars"))
+        Dim checker = Path.Combine(Application.StartupPath, "updatechecker.exe")
+        If Not File.Exists(checker) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "updatechecker.exe"), checker)
+        Dim shown As New Actor_Toolkit()
+        toolkit = shown
+        Return ClosingDialogs(Sub()
+                                  shown.Show()
+                                  PumpUntil(Function() False, 300)
+                              End Sub)
+    End Function
+
+    Public Function Child(Of T As Form)(toolkit As Actor_Toolkit) As T
+        Return toolkit.MdiChildren.OfType(Of T)().Single()
+    End Function
+
+    Public Function Editor(toolkit As Actor_Toolkit) As ScintillaNET.Scintilla
+        Return Find(Of ScintillaNET.Scintilla)(Child(Of ScriptForm)(toolkit), "TextBox1")
+    End Function
+
+    ''' <summary>The main window's menu or toolbar item of that name.</summary>
+    Public Function Item(toolkit As Actor_Toolkit, name As String) As ToolStripItem
+        Dim all As Func(Of ToolStripItemCollection, IEnumerable(Of ToolStripItem)) =
+            Function(items) items.Cast(Of ToolStripItem)().SelectMany(
+                Function(i) {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, all(DirectCast(i, ToolStripDropDownItem).DropDownItems), {})))
+        Return toolkit.Controls.OfType(Of ToolStrip)().SelectMany(Function(s) all(s.Items)).Single(Function(i) i.Name = name)
+    End Function
+
+    ''' <summary>Opens an item of the tools list as a double-click on it does.</summary>
+    Public Sub OpenTool(toolkit As Actor_Toolkit, text As String)
+        Dim tools = Find(Of ListBox)(toolkit, "lstTools")
+        tools.SelectedItem = tools.Items.Cast(Of String)().Single(Function(s) s.Trim() = text)
+        tools.Focus()
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tools, {EventArgs.Empty})
+    End Sub
+
+    Public Sub CloseToolkit(toolkit As Actor_Toolkit)
+        ' A changed script is not saved: the save prompt is answered No.
+        ClosingDialogs(Sub()
+                           For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                               f.Close()
+                           Next
+                       End Sub, DialogResult.No)
+    End Sub
 End Module

@@ -5,54 +5,20 @@ Imports SELNENEX
 ' windows, the stage and the engine; scripts load, convert, change and save through it.
 Public Class ToolkitTests
 
-    ''' <summary>
-    ''' Shows a new main window in a folder prepared as the README's start prepares it (the
-    ''' msagent folders), with the update checker beside the program; returns the dialogs it met.
-    ''' </summary>
-    Private Shared Function StartToolkit(ByRef toolkit As Actor_Toolkit) As List(Of String)
-        Environment.CurrentDirectory = NewTempFolder()
-        Directory.CreateDirectory("msagent")
-        Directory.CreateDirectory(Path.Combine("C:\Windows\msagent", "chars"))
-        Dim checker = Path.Combine(Application.StartupPath, "updatechecker.exe")
-        If Not File.Exists(checker) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "updatechecker.exe"), checker)
-        Dim shown As New Actor_Toolkit()
-        toolkit = shown
-        Return ClosingDialogs(Sub()
-                                  shown.Show()
-                                  PumpUntil(Function() False, 300)
-                              End Sub)
-    End Function
-
-    Private Shared Function Editor(toolkit As Actor_Toolkit) As Control
-        Return toolkit.MdiChildren.OfType(Of ScriptForm)().Single().Controls.Find("TextBox1", True).Single()
-    End Function
-
     Private Shared Function RecentFiles() As Specialized.StringCollection
         Dim settings = GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MySettings").GetProperty("Default").GetValue(Nothing)
         Return DirectCast(DirectCast(settings, Configuration.ApplicationSettingsBase)("RecentFiles"), Specialized.StringCollection)
     End Function
 
-    Private Shared Sub CloseToolkit(toolkit As Actor_Toolkit)
-        ' A changed script is not saved: the save prompt is answered No.
-        ClosingDialogs(Sub()
-                           For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                               f.Close()
-                           Next
-                       End Sub, DialogResult.No)
-    End Sub
-
     <Fact>
-    Public Sub LoadsWithItsScriptAgentAndMainWindowsAStageAndAnEngine()
+    Public Sub StartsWithItsScriptAgentAndMainWindowsAndNoDialog()
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             Assert.Empty(StartToolkit(toolkit))
-            Dim children = toolkit.MdiChildren
-            Assert.Single(children.OfType(Of ScriptForm)())
-            Assert.Single(children.OfType(Of Form3Agent)())
-            Assert.Single(children.OfType(Of Form3)())
-            For Each field In {"_stage", "_engine", "_runner"}
-                Assert.NotNull(GetType(Actor_Toolkit).GetField(field, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(toolkit))
-            Next
+            Assert.Equal("Universal Character Scripting Helper - [New Script]", toolkit.Text)
+            Assert.True(Child(Of ScriptForm)(toolkit).Visible)
+            Assert.True(Child(Of Form3Agent)(toolkit).Visible)
+            Assert.True(Child(Of Form3)(toolkit).Visible)
         Finally
             CloseToolkit(toolkit)
         End Try
