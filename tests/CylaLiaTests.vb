@@ -35,11 +35,70 @@ Public Class CylaLiaTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Waits until the screen's pixels, sampled on a grid, meet the condition (on Xvfb an effect's
+    ''' window shows solid, its transparency ignored).
+    ''' </summary>
+    Private Shared Function ScreenShows(condition As Func(Of List(Of Color), Boolean)) As Boolean
+        Dim bounds = Screen.PrimaryScreen.Bounds
+        Return PumpUntil(Function()
+                             Using shot As New Bitmap(bounds.Width, bounds.Height)
+                                 Using g = Graphics.FromImage(shot)
+                                     g.CopyFromScreen(0, 0, 0, 0, bounds.Size)
+                                 End Using
+                                 Dim samples As New List(Of Color)
+                                 For x = 0 To bounds.Width - 1 Step 8
+                                     For y = 0 To bounds.Height - 1 Step 8
+                                         samples.Add(shot.GetPixel(x, y))
+                                     Next
+                                 Next
+                                 Return condition(samples)
+                             End Using
+                         End Function, 10000)
+    End Function
+
     <Fact>
     Public Sub UnknownEffectFallsBackToConfettiAndStillCloses()
-        Using p = StartCylaLia("-sparkles -500")
-            Assert.True(p.WaitForExit(15000), "the unknown effect did not close itself")
-            Assert.Equal(0, p.ExitCode)
+        Using p = StartCylaLia("-sparkles -4000")
+            Try
+                ' Confetti: coloured pieces over the magenta transparency key.
+                Assert.True(ScreenShows(Function(c) c.Where(Function(x) x.ToArgb() = Color.Magenta.ToArgb()).Count() > c.Count \ 2 AndAlso
+                                                    c.Any(Function(x) x.ToArgb() <> Color.Magenta.ToArgb())), "no confetti was shown")
+                Assert.True(p.WaitForExit(15000), "the unknown effect did not close itself")
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TintShowsItsColourAndClosesItselfWhenItFadesOut()
+        Using p = StartCylaLia("-tint:#FF0000 -1000")
+            Try
+                Assert.True(ScreenShows(Function(c) c.All(Function(x) x.ToArgb() = Color.Red.ToArgb())), "the tint was not shown")
+                Assert.True(p.WaitForExit(15000), "the tint did not close itself")
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImageBackdropShowsTheImage()
+        Dim image = Path.Combine(NewTempFolder(), "backdrop.png")
+        Using bmp As New Bitmap(8, 8)
+            Using g = Graphics.FromImage(bmp)
+                g.Clear(Color.Lime)
+            End Using
+            bmp.Save(image, Imaging.ImageFormat.Png)
+        End Using
+        Using p = StartCylaLia("-backgroundimage """ & image & """")
+            Try
+                Assert.True(ScreenShows(Function(c) c.Where(Function(x) x.ToArgb() = Color.Lime.ToArgb()).Count() > c.Count \ 2), "the image was not shown")
+                Assert.False(p.HasExited, "the backdrop closed by itself")
+            Finally
+                p.Kill()
+            End Try
         End Using
     End Sub
 
