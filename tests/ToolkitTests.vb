@@ -121,4 +121,48 @@ Public Class ToolkitTests
             CloseToolkit(toolkit)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TypingUndoesAndRedoesByKeyAndAReplaceAllUndoesInOneStep()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim box = Editor(toolkit)
+            box.FindForm().Activate()
+            box.Focus()
+            Assert.True(PumpUntil(Function() toolkit.ActiveMdiChild Is box.FindForm(), 2000))
+            ' Keys reach the editor as a key press does: characters through its window procedure,
+            ' shortcuts through its ProcessCmdKey.
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim type = Sub(chars As String)
+                           For Each c In chars
+                               GetType(Control).GetMethod("WndProc", flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+                           Next
+                       End Sub
+            Dim press = Sub(key As Keys) GetType(Control).GetMethod("ProcessCmdKey", flags).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
+            Dim shown = Function() box.Text.Replace(vbCr, "")
+
+            type("Actor_A.Show()" & vbCr & "Actor_A.Hide()")
+            press(Keys.Control Or Keys.Z)
+            Assert.Equal("Actor_A.Show()" & vbLf, shown())
+            press(Keys.Control Or Keys.Z)
+            Assert.Equal("Actor_A.Show()", shown())
+            DirectCast(toolkit.MainMenuStrip.Items("EditToolStripMenuItem"), ToolStripMenuItem).DropDownItems("UndoToolStripMenuItem").PerformClick()
+            Assert.Equal("Actor_A.Show()", shown())
+            press(Keys.Control Or Keys.Y)
+            press(Keys.Control Or Keys.Y)
+            Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", shown())
+
+            toolkit.ShowFindReplace()
+            Dim find = toolkit.MdiChildren.OfType(Of FindReplaceForm)().Single()
+            find.Controls.Find("txtFind", True).Single().Text = "Actor_A"
+            find.Controls.Find("txtReplace", True).Single().Text = "Actor_B"
+            Assert.Equal({"Replace All"}, ClosingDialogs(Sub() DirectCast(find.Controls.Find("btnReplaceAll", True).Single(), Button).PerformClick(), DialogResult.OK))
+            Assert.Equal("Actor_B.Show()" & vbLf & "Actor_B.Hide()", shown())
+            press(Keys.Control Or Keys.Z)
+            Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", shown())
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
 End Class

@@ -61,15 +61,88 @@ Namespace Global.ScintillaNET
             ScrollToCaret()
         End Sub
 
-        Public Sub EmptyUndoBuffer()
+        ' The editor keeps its own undo history: each state of the text, oldest first, and the
+        ' index of the one shown.
+        Private ReadOnly _history As New List(Of String) From {""}
+        Private _current As Integer
+        Private _grouping As Boolean
+        Private _groupHasStep As Boolean
+        Private _typing As Boolean
+        Private _restoring As Boolean
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            ' Mono's own undo buffer is emptied now and again once the edit is done (its Paste records
+            ' its step after this event), so Mono's CanUndo stays False and its Undo never acts.
             ClearUndo()
+            If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf ClearUndo))
+            Dim now = Me.Text
+            If Not _restoring AndAlso now <> _history(_current) Then
+                ' A character typed at the caret, other than a line break, joins the run of typing
+                ' before it; the changes between BeginUndoAction and EndUndoAction make one step.
+                Dim caret = SelectionStart
+                Dim typed = Not _grouping AndAlso now.Length = _history(_current).Length + 1 AndAlso caret > 0 AndAlso
+                    now(caret - 1) <> vbLf AndAlso now.Remove(caret - 1, 1) = _history(_current)
+                If Not (typed AndAlso _typing) AndAlso Not (_grouping AndAlso _groupHasStep) Then
+                    _history.RemoveRange(_current + 1, _history.Count - _current - 1)
+                    _history.Add(now)
+                    _current += 1
+                End If
+                _history(_current) = now
+                _typing = typed
+                _groupHasStep = _grouping
+            End If
+            MyBase.OnTextChanged(e)
         End Sub
 
-        ' A RichTextBox can't group edits into one undo step, so each edit stays its own step.
+        ' Ctrl+Z undoes in the editor itself, as in the control this stands in for: Mono offers a
+        ' command key to the main window's menu shortcuts (Edit > Undo) before the main window's own
+        ' ProcessCmdKey sees it.
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+            If keyData = (Keys.Control Or Keys.Z) Then
+                Undo()
+                Return True
+            End If
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+
+        Public Shadows Sub Undo()
+            If _current > 0 Then Restore(_current - 1)
+        End Sub
+
+        Public Shadows Sub Redo()
+            If _current < _history.Count - 1 Then Restore(_current + 1)
+        End Sub
+
+        ' Shows the state at index, with the caret at the end of the part that changed.
+        Private Sub Restore(index As Integer)
+            Dim before = Me.Text
+            Dim state = _history(index)
+            Dim sameTail = 0
+            While sameTail < Math.Min(before.Length, state.Length) AndAlso before(before.Length - 1 - sameTail) = state(state.Length - 1 - sameTail)
+                sameTail += 1
+            End While
+            _current = index
+            _typing = False
+            _restoring = True
+            Me.Text = state
+            _restoring = False
+            Me.Select(state.Length - sameTail, 0)
+        End Sub
+
+        Public Sub EmptyUndoBuffer()
+            _history.Clear()
+            _history.Add(Me.Text)
+            _current = 0
+            _typing = False
+        End Sub
+
         Public Sub BeginUndoAction()
+            _grouping = True
+            _groupHasStep = False
         End Sub
 
         Public Sub EndUndoAction()
+            _grouping = False
         End Sub
 
     End Class
