@@ -35,9 +35,10 @@ Public Module DialogGuard
     ''' Runs the action while any modal dialog that opens is answered at once, so a test fails
     ''' instead of hanging: a file dialog picks fileName (when given) with its Open or Save button,
     ''' any other dialog (a message box) is closed with the given result. Returns the captions of
-    ''' the dialogs it closed, file dialogs left out.
+    ''' the dialogs it closed, file dialogs left out; messages, when given, gets their texts.
     ''' </summary>
-    Public Function ClosingDialogs(action As Action, Optional answer As DialogResult = DialogResult.Cancel, Optional fileName As String = Nothing) As List(Of String)
+    Public Function ClosingDialogs(action As Action, Optional answer As DialogResult = DialogResult.Cancel, Optional fileName As String = Nothing,
+                                   Optional messages As List(Of String) = Nothing) As List(Of String)
         Dim closed As New List(Of String)
         Dim picked As New HashSet(Of Form)
         Using t As New Timer() With {.Interval = 100}
@@ -52,6 +53,7 @@ Public Module DialogGuard
                                            f.BeginInvoke(New Action(AddressOf DirectCast(field("openSaveButton"), Button).PerformClick))
                                        Else
                                            closed.Add(f.Text)
+                                           messages?.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f)))
                                            f.DialogResult = answer
                                        End If
                                    Next
@@ -76,7 +78,10 @@ Public Module ToolkitSupport
         Directory.CreateDirectory(Path.Combine("C:\Windows\msagent", "chars"))
         Dim checker = Path.Combine(Application.StartupPath, "updatechecker.exe")
         If Not File.Exists(checker) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "updatechecker.exe"), checker)
-        Dim shown As New Actor_Toolkit()
+        ' The program's main window is the default instance (My.Forms.Actor_Toolkit), which the
+        ' welcome window calls.
+        Dim forms = GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        Dim shown = DirectCast(forms.GetType().GetProperty("Actor_Toolkit").GetValue(forms), Actor_Toolkit)
         toolkit = shown
         Return ClosingDialogs(Sub()
                                   shown.Show()
@@ -104,8 +109,13 @@ Public Module ToolkitSupport
     Public Sub OpenTool(toolkit As Actor_Toolkit, text As String)
         Dim tools = Find(Of ListBox)(toolkit, "lstTools")
         tools.SelectedItem = tools.Items.Cast(Of String)().Single(Function(s) s.Trim() = text)
-        tools.Focus()
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tools, {EventArgs.Empty})
+        DoubleClick(tools)
+    End Sub
+
+    ''' <summary>Raises a control's DoubleClick as a double-click on its selected item does.</summary>
+    Public Sub DoubleClick(control As Control)
+        control.Focus()
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {EventArgs.Empty})
     End Sub
 
     Public Sub CloseToolkit(toolkit As Actor_Toolkit)

@@ -5,11 +5,6 @@ Imports SELNENEX
 ' windows, the stage and the engine; scripts load, convert, change and save through it.
 Public Class ToolkitTests
 
-    Private Shared Function RecentFiles() As Specialized.StringCollection
-        Dim settings = GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MySettings").GetProperty("Default").GetValue(Nothing)
-        Return DirectCast(DirectCast(settings, Configuration.ApplicationSettingsBase)("RecentFiles"), Specialized.StringCollection)
-    End Function
-
     <Fact>
     Public Sub StartsWithItsScriptAgentAndMainWindowsAndNoDialog()
         Dim toolkit As Actor_Toolkit = Nothing
@@ -25,7 +20,7 @@ Public Class ToolkitTests
     End Sub
 
     <Fact>
-    Public Sub OpenRecentScriptLoadsAnAtsAndKeepsTheTenNewestRecentFilesFirst()
+    Public Sub WelcomeWindowsRecentListOpensAScriptAndKeepsTheTenNewestFirst()
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
@@ -34,19 +29,77 @@ Public Class ToolkitTests
                 File.WriteAllText(f, "Actor_A.Speak(""" & Path.GetFileName(f) & """)")
                 toolkit.OpenRecentScript(f)
             Next
+            Application.OpenForms.OfType(Of StartupWindow)().ToList().ForEach(Sub(w) w.Close())
+            Item(toolkit, "WelcomeWindowToolStripMenuItem").PerformClick()
 
-            Assert.Equal("Actor_A.Speak(""script11.ats"")", Editor(toolkit).Text)
-            Dim recent = RecentFiles()
-            Assert.Equal(10, recent.Count)
-            Assert.Equal(files(10), recent(0))
-            Assert.DoesNotContain(files(0), recent.Cast(Of String)())
+            Dim recent = Find(Of ListView)(Application.OpenForms.OfType(Of StartupWindow)().Single(), "RecentListView")
+            Assert.Equal(files.Skip(1).Reverse(), recent.Items.Cast(Of ListViewItem)().Select(Function(i) CStr(i.Tag)))
+            DirectCast(recent.Parent.Parent, TabControl).SelectedTab = DirectCast(recent.Parent, TabPage)
+            recent.Items(9).Selected = True
+            DoubleClick(recent)
+            Assert.Equal("Actor_A.Speak(""script2.ats"")", Editor(toolkit).Text)
+            Assert.Equal("Universal Character Scripting Helper - script2.ats", toolkit.Text)
         Finally
             CloseToolkit(toolkit)
         End Try
     End Sub
 
     <Fact>
-    Public Sub MshScriptLoadsConvertedByTheMashRules()
+    Public Sub NewAsksToSaveAChangedScriptAndStartsAnEmptyOne()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Editor(toolkit).Text = "Actor_A.Show()"
+            Dim newItem = Item(toolkit, "NewToolStripMenuItem")
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() newItem.PerformClick(), DialogResult.Cancel))
+            Assert.Equal("Actor_A.Show()", Editor(toolkit).Text)
+
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() newItem.PerformClick(), DialogResult.No))
+            Assert.Equal("", Editor(toolkit).Text)
+            Assert.Equal("Universal Character Scripting Helper - [New Script]", toolkit.Text)
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesTheScriptToTheChosenFile()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim ats = Path.Combine(NewTempFolder(), "saved.ats")
+            Editor(toolkit).Text = "Actor_A.Show()"
+            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "SaveAsToolStripMenuItem").PerformClick(), fileName:=ats))
+
+            Assert.Equal("Actor_A.Show()", File.ReadAllText(ats))
+            Assert.Equal("Universal Character Scripting Helper - saved.ats", toolkit.Text)
+            Assert.True(toolkit.ConfirmSaveIfNeeded(), "a saved script still asked to be saved")
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoadAtsOpensTheChosenScriptWithNothingToUndo()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim ats = Path.Combine(NewTempFolder(), "loaded.ats")
+            File.WriteAllText(ats, "Actor_A.Hide()")
+            Editor(toolkit).Text = "Actor_A.Show()"
+            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "LoadToolStripMenuItem").PerformClick(), fileName:=ats))
+
+            Assert.Equal("Actor_A.Hide()", Editor(toolkit).Text)
+            Assert.Equal("Universal Character Scripting Helper - loaded.ats", toolkit.Text)
+            Editor(toolkit).Undo()
+            Assert.Equal("Actor_A.Hide()", Editor(toolkit).Text)
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoadMshConvertsTheScriptByTheMashRules()
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
@@ -54,7 +107,7 @@ Public Class ToolkitTests
             File.WriteAllLines(msh, {"' a comment", "BGColor ""#ff0000""", "Andy.Width = 50", "Andy.Height = 83",
                                      "Andy.MoveTo 10, 20", "Set Req = Andy.Play ""Wave""", "WaitFor Req",
                                      "Andy.Speak ""She said """"hi""""""", "Dim x", "Andy.Dance"})
-            ClosingDialogs(Sub() toolkit.OpenRecentScript(msh))
+            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "LoadMSHToolStripMenuItem").PerformClick(), fileName:=msh))
 
             Assert.Equal(String.Join(vbLf, {"Background.Color(""Red"")", "Agent_Andy.SetSize(66)", "Agent_Andy.MoveTo(10, 20)",
                                             "Agent_Andy.Play(""Wave"")", "Agent_Andy.Speak(""She said \""hi\"""")", ""}),
@@ -76,11 +129,10 @@ Public Class ToolkitTests
             Assert.True(toolkit.ConfirmSaveIfNeeded(), "an unchanged script asked to be saved")
 
             Editor(toolkit).Text = "Actor_A.Show()" & vbLf & "Actor_A.Hide()"
-            Dim status = DirectCast(toolkit.Controls.Find("StatusStrip", False).Single(), StatusStrip)
-            Assert.Equal("1 of 2", status.Items.Find("ToolStripStatusLabel2", False).Single().Text)
+            Assert.Equal("1 of 2", Item(toolkit, "ToolStripStatusLabel2").Text)
             Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() Assert.False(toolkit.ConfirmSaveIfNeeded())))
 
-            DirectCast(toolkit.MainMenuStrip.Items("FileMenu"), ToolStripMenuItem).DropDownItems("SaveToolStripMenuItem").PerformClick()
+            Item(toolkit, "SaveToolStripMenuItem").PerformClick()
             Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", File.ReadAllText(ats).Replace(vbCr, ""))
             Assert.True(toolkit.ConfirmSaveIfNeeded(), "a saved script still asked to be saved")
         Finally
@@ -113,17 +165,19 @@ Public Class ToolkitTests
             Assert.Equal("Actor_A.Show()" & vbLf, shown())
             press(Keys.Control Or Keys.Z)
             Assert.Equal("Actor_A.Show()", shown())
-            DirectCast(toolkit.MainMenuStrip.Items("EditToolStripMenuItem"), ToolStripMenuItem).DropDownItems("UndoToolStripMenuItem").PerformClick()
+            Item(toolkit, "UndoToolStripMenuItem").PerformClick()
             Assert.Equal("Actor_A.Show()", shown())
             press(Keys.Control Or Keys.Y)
             press(Keys.Control Or Keys.Y)
             Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", shown())
 
-            toolkit.ShowFindReplace()
-            Dim find = toolkit.MdiChildren.OfType(Of FindReplaceForm)().Single()
+            Item(toolkit, "FindAndReplaceToolStripMenuItem").PerformClick()
+            Dim find = Child(Of FindReplaceForm)(toolkit)
             find.Controls.Find("txtFind", True).Single().Text = "Actor_A"
             find.Controls.Find("txtReplace", True).Single().Text = "Actor_B"
-            Assert.Equal({"Replace All"}, ClosingDialogs(Sub() DirectCast(find.Controls.Find("btnReplaceAll", True).Single(), Button).PerformClick(), DialogResult.OK))
+            Dim messages As New List(Of String)
+            Assert.Equal({"Replace All"}, ClosingDialogs(Sub() DirectCast(find.Controls.Find("btnReplaceAll", True).Single(), Button).PerformClick(), DialogResult.OK, messages:=messages))
+            Assert.Equal({"2 replacement(s) made."}, messages)
             Assert.Equal("Actor_B.Show()" & vbLf & "Actor_B.Hide()", shown())
             press(Keys.Control Or Keys.Z)
             Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", shown())
