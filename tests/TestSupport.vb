@@ -35,9 +35,10 @@ Public Module DialogGuard
     ''' Runs the action while any modal dialog that opens is answered at once, so a test fails
     ''' instead of hanging: a file dialog picks fileName (when given) with its Open or Save button,
     ''' any other dialog (a message box) is closed with the given result. Returns the captions of
-    ''' the dialogs it closed, file dialogs left out.
+    ''' the dialogs it closed, file dialogs left out, and adds the message boxes' texts to messages
+    ''' when it is given.
     ''' </summary>
-    Public Function ClosingDialogs(action As Action, Optional answer As DialogResult = DialogResult.Cancel, Optional fileName As String = Nothing) As List(Of String)
+    Public Function ClosingDialogs(action As Action, Optional answer As DialogResult = DialogResult.Cancel, Optional fileName As String = Nothing, Optional messages As List(Of String) = Nothing) As List(Of String)
         Dim closed As New List(Of String)
         Dim picked As New HashSet(Of Form)
         Using t As New Timer() With {.Interval = 100}
@@ -52,6 +53,8 @@ Public Module DialogGuard
                                            f.BeginInvoke(New Action(AddressOf DirectCast(field("openSaveButton"), Button).PerformClick))
                                        Else
                                            closed.Add(f.Text)
+                                           ' Mono's message box keeps its text in msgbox_text.
+                                           messages?.Add(TryCast(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f), String))
                                            f.DialogResult = answer
                                        End If
                                    Next
@@ -116,4 +119,9 @@ Public Module ToolkitSupport
                            Next
                        End Sub, DialogResult.No)
     End Sub
+
+    ''' <summary>The program's settings (My.Settings), read and set by name.</summary>
+    Public Function ProgramSettings() As Configuration.ApplicationSettingsBase
+        Return DirectCast(GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+    End Function
 End Module
