@@ -126,4 +126,9 @@ Public Module ToolkitSupport
                            Next
                        End Sub, DialogResult.No)
     End Sub
+
+    ''' <summary>The program's settings (My.Settings), read and set by name.</summary>
+    Public Function ProgramSettings() As Configuration.ApplicationSettingsBase
+        Return DirectCast(GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MySettings").GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+    End Function
 End Module
