@@ -90,7 +90,7 @@ Public Class ToolsTests
             OpenTool(toolkit, "Modules")
             Dim modules = Find(Of ListView)(Child(Of ModuleList)(toolkit), "ListView1")
             modules.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name).Selected = True
-            Assert.Empty(ClosingDialogs(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(modules, {EventArgs.Empty})))
+            Assert.Empty(ClosingDialogs(Sub() DoubleClick(modules)))
 
             Assert.Equal("Agent_AGENT.Speak(""From a module"")" & Environment.NewLine & "SELNENEX.SetVar(""n"", ""5"")" & Environment.NewLine, Editor(toolkit).Text)
         Finally
@@ -119,8 +119,7 @@ Public Class ToolsTests
 
     <Fact>
     Public Sub SettingsWindowSavesAValueTypedIntoItsGrid()
-        Dim settingsType = GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MySettings")
-        Dim settings = DirectCast(settingsType.GetProperty("Default").GetValue(Nothing), Configuration.ApplicationSettingsBase)
+        Dim settings = ProgramSettings()
         Dim before = settings("SpeakboxDefaultText")
         Dim typed = "Typed " & Guid.NewGuid().ToString("N")
         Dim toolkit As Actor_Toolkit = Nothing
@@ -142,7 +141,7 @@ Public Class ToolsTests
             box.PreProcessMessage(Message.Create(box.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero))
             window.Close()
 
-            Assert.Equal(typed, DirectCast(Activator.CreateInstance(settingsType), Configuration.ApplicationSettingsBase)("SpeakboxDefaultText"))
+            Assert.Equal(typed, DirectCast(Activator.CreateInstance(settings.GetType()), Configuration.ApplicationSettingsBase)("SpeakboxDefaultText"))
         Finally
             settings("SpeakboxDefaultText") = before
             settings.Save()
