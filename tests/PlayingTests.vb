@@ -59,10 +59,7 @@ Public Class PlayingTests
     ''' <summary>Copies files of the program's build output beside the program where they are missing.</summary>
     Private Sub CopyBesideProgram(ParamArray names As String())
         For Each name In names
-            Dim target = Path.Combine(Application.StartupPath, name)
-            If File.Exists(target) Then Continue For
-            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), target)
-            _copied.Add(target)
+            If ToolkitSupport.CopyBesideProgram(name) Then _copied.Add(Path.Combine(Application.StartupPath, name))
         Next
     End Sub
 

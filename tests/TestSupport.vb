@@ -76,8 +76,7 @@ Public Module ToolkitSupport
         Environment.CurrentDirectory = NewTempFolder()
         Directory.CreateDirectory("msagent")
         Directory.CreateDirectory(Path.Combine("C:\Windows\msagent", "chars"))
-        Dim checker = Path.Combine(Application.StartupPath, "updatechecker.exe")
-        If Not File.Exists(checker) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "updatechecker.exe"), checker)
+        CopyBesideProgram("updatechecker.exe")
         ' The program's main window is the default instance (My.Forms.Actor_Toolkit), which the
         ' welcome window calls.
         Dim forms = GetType(Actor_Toolkit).Assembly.GetType("SELNENEX.My.MyProject").GetProperty("Forms", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
@@ -87,6 +86,17 @@ Public Module ToolkitSupport
                                   shown.Show()
                                   PumpUntil(Function() False, 300)
                               End Sub)
+    End Function
+
+    ''' <summary>
+    ''' Copies a file of the program's build output beside the program (the test host's folder)
+    ''' when it is missing there; True when it copied it.
+    ''' </summary>
+    Public Function CopyBesideProgram(name As String) As Boolean
+        Dim target = Path.Combine(Application.StartupPath, name)
+        If File.Exists(target) Then Return False
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), target)
+        Return True
     End Function
 
     Public Function Child(Of T As Form)(toolkit As Actor_Toolkit) As T

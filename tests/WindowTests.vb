@@ -131,8 +131,7 @@ Public Class WindowTests
         Dim source = Path.Combine(NewTempFolder(), "Installed.acs")
         File.WriteAllLines(source, {"Name: Installed", "Width: 64", "Height: 64"})
         ' The Install button starts the installer beside the program, here the test host's folder.
-        Dim installer = Path.Combine(Application.StartupPath, "UCSHACSInstaller.exe")
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UCSHACSInstaller.exe"), installer, True)
+        CopyBesideProgram("UCSHACSInstaller.exe")
         Dim toolkit As Actor_Toolkit = Nothing
         Dim target = Path.Combine(AgentCharsFolder, "Installed.acs")
         Try
