@@ -141,6 +141,26 @@ Public Class ToolkitTests
     End Sub
 
     <Fact>
+    Public Sub TheScriptWindowClosedAndBroughtBackIsStillTheProgramsEditor()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Child(Of ScriptForm)(toolkit).Close()
+            Item(toolkit, "CloseAllToolStripMenuItem").PerformClick()
+            OpenTool(toolkit, "Script")
+            Assert.Equal(FormWindowState.Normal, Child(Of ScriptForm)(toolkit).WindowState)
+
+            Editor(toolkit).Text = "Actor_A.Show()" & vbLf & "Actor_A.Hide()"
+            Assert.Equal("1 of 2", Item(toolkit, "ToolStripStatusLabel2").Text)
+            Dim ats = Path.Combine(NewTempFolder(), "kept.ats")
+            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "SaveAsToolStripMenuItem").PerformClick(), fileName:=ats))
+            Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", File.ReadAllText(ats).Replace(vbCr, ""))
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TypingUndoesAndRedoesByKeyAndAReplaceAllUndoesInOneStep()
         Dim toolkit As Actor_Toolkit = Nothing
         Try
@@ -181,6 +201,35 @@ Public Class ToolkitTests
             Assert.Equal("Actor_B.Show()" & vbLf & "Actor_B.Hide()", shown())
             press(Keys.Control Or Keys.Z)
             Assert.Equal("Actor_A.Show()" & vbLf & "Actor_A.Hide()", shown())
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyAndPasteExchangeThePlainTextAtTheCaretAlsoAfterAnUndo()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim box = Editor(toolkit)
+            box.FindForm().Activate()
+            box.Focus()
+            Assert.True(PumpUntil(Function() toolkit.ActiveMdiChild Is box.FindForm(), 2000))
+            Dim press = Sub(key As Keys) GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
+            Dim text = "Show" & vbLf & "alpha" & vbLf & "beta" & vbLf
+            Dim pasted = text & "alpha" & vbLf & "beta" & vbLf
+
+            box.Text = text
+            box.Select(5, 11)
+            Item(toolkit, "CopyToolStripMenuItem").PerformClick()
+            box.Select(box.TextLength, 0)
+            press(Keys.Control Or Keys.V)
+            Assert.Equal(pasted, box.Text)
+            press(Keys.Control Or Keys.Z)
+            Item(toolkit, "PasteToolStripMenuItem").PerformClick()
+            Assert.Equal(pasted, box.Text)
+            press(Keys.Control Or Keys.Z)
+            Assert.Equal(text, box.Text)
         Finally
             CloseToolkit(toolkit)
         End Try

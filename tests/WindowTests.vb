@@ -48,10 +48,12 @@ Public Class WindowTests
         Try
             StartToolkit(toolkit)
             Dim main = Child(Of Form3)(toolkit)
+            ' A line typed without its Enter: the recorded line comes on a line of its own.
+            Editor(toolkit).Text = "Actor_WindowSample.Hide()"
             Find(Of ListBox)(main, "ActorListBox").SelectedItem = "WindowSample"
             Find(Of Button)(main, "ShowButton").PerformClick()
 
-            Assert.Equal("Actor_WindowSample.Show()" & Environment.NewLine, Editor(toolkit).Text)
+            Assert.Equal("Actor_WindowSample.Hide()" & Environment.NewLine & "Actor_WindowSample.Show()" & Environment.NewLine, Editor(toolkit).Text)
             Assert.True(PumpUntil(Function() Application.OpenForms.OfType(Of ActorSlotForm)().Any(Function(f) f.Visible AndAlso f.ActorControl.Visible), 5000), "the actor was not shown")
         Finally
             CloseToolkit(toolkit)

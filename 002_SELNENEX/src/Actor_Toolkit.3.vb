@@ -298,6 +298,7 @@ Partial Public Class Actor_Toolkit
         ' bring existing one to front
         For Each frm As Form In Me.MdiChildren
             If TypeOf frm Is T Then
+                If frm.WindowState = FormWindowState.Minimized Then frm.WindowState = FormWindowState.Normal
                 frm.Activate()
                 Return
             End If

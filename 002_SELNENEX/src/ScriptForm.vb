@@ -23,7 +23,9 @@ Public Class ScriptForm
         End Get
     End Property
 
+    ' An unfinished last line is ended first, so the line stands on its own.
     Public Sub AppendLine(line As String)
+        If TextBox1.TextLength > 0 AndAlso Not TextBox1.Text.EndsWith(vbLf) Then line = Environment.NewLine & line
         TextBox1.AppendText(line & Environment.NewLine)
         TextBox1.GotoPosition(TextBox1.TextLength)
     End Sub
@@ -35,6 +37,17 @@ Public Class ScriptForm
         Catch ex As Exception
             MessageBox.Show("Could not open the recovery folder: " & ex.Message & Environment.NewLine & RecoveryFolder)
         End Try
+    End Sub
+
+    ' As the Agent window does: a user's close only minimises the window, so the one editor lives
+    ' as long as the main window; the main window's closing and the program's exit close it.
+    Private Sub ScriptForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        Select Case e.CloseReason
+            Case CloseReason.MdiFormClosing, CloseReason.ApplicationExitCall, CloseReason.TaskManagerClosing, CloseReason.WindowsShutDown
+            Case Else
+                e.Cancel = True
+                WindowState = FormWindowState.Minimized
+        End Select
     End Sub
 
     ' The backup is written once the text has stopped changing for the timer's interval.

@@ -1,5 +1,7 @@
 ' Stands in for the ScintillaNET editor control (ScintillaNET.dll, v3 API), whose native SciLexer
-' can't load here: a RichTextBox with the Scintilla members that SELNENEX calls.
+' can't load here: a multiline TextBox with the Scintilla members that SELNENEX calls. Its copy,
+' cut and paste exchange plain text at the caret, as the control's do (a RichTextBox's go through
+' the rich-text format, which Mono garbles).
 Namespace Global.ScintillaNET
 
     Public Enum SearchFlags
@@ -8,7 +10,14 @@ Namespace Global.ScintillaNET
     End Enum
 
     Public Class Scintilla
-        Inherits RichTextBox
+        Inherits TextBox
+
+        Public Sub New()
+            Multiline = True
+            AcceptsReturn = True
+            ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+            MaxLength = Integer.MaxValue
+        End Sub
 
         ' The span that SearchInTarget searches and ReplaceTarget replaces.
         Public Property TargetStart As Integer
@@ -113,12 +122,17 @@ Namespace Global.ScintillaNET
             If _current < _history.Count - 1 Then Restore(_current + 1)
         End Sub
 
-        ' Shows the state at index, with the caret at the end of the part that changed.
+        ' Shows the state at index, with the caret at the end of the part that changed: the text
+        ' after the part that both states begin with and before the part that they end with.
         Private Sub Restore(index As Integer)
             Dim before = Me.Text
             Dim state = _history(index)
+            Dim sameHead = 0
+            While sameHead < Math.Min(before.Length, state.Length) AndAlso before(sameHead) = state(sameHead)
+                sameHead += 1
+            End While
             Dim sameTail = 0
-            While sameTail < Math.Min(before.Length, state.Length) AndAlso before(before.Length - 1 - sameTail) = state(state.Length - 1 - sameTail)
+            While sameTail < Math.Min(before.Length, state.Length) - sameHead AndAlso before(before.Length - 1 - sameTail) = state(state.Length - 1 - sameTail)
                 sameTail += 1
             End While
             _current = index
