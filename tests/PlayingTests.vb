@@ -220,23 +220,56 @@ Public Class PlayingTests
         Assert.Equal({"-backgroundcolor Navy", "-clearbackground", "-confetti -3000"}, seen.OrderBy(Function(s) s))
     End Sub
 
+    ''' <summary>The snippet that the Agent window's Insert SELNENEX Function menu puts into its Speak box.</summary>
+    Private Function Snippet(title As String) As String
+        Dim box = Find(Of TextBox)(Child(Of Form3Agent)(_toolkit), "TextBox1")
+        Dim functions = box.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Insert SELNENEX Function")
+        box.Text = ""
+        functions.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = title).PerformClick()
+        Return box.Text
+    End Function
+
     <Fact>
     Public Sub InsertedSelnenexFunctionsExpandWithAScriptsVariableAndTheirCharacters()
         AddAgentCharacter()
-        Play(String.Join(vbLf, {"SELNENEX.SetVar(""score"", ""75"")", "Agent_Sample.Show()", A & "Speak(""I am SELNENEX.ActorProp(""""Name"""")"")"}),
-             Function() BalloonShows("I am Playing Actor"))
         File.WriteAllText("C:\test.txt", "read from a file")
+        ' Each snippet spoken by the actor in a line of its own, its quotes doubled as in any Speak.
+        Dim titles = {"Math", "If / Condition", "Number Variable", "Read File", "Agent Property", "Actor Property"}
+        Dim lines = titles.Select(Function(t) A & "Speak(""" & Snippet(t).Replace("""", """""") & """, 300)").ToList()
+        Dim said As New List(Of String)
+        Play(String.Join(vbLf, {"SELNENEX.SetVar(""score"", ""75"")", "Agent_Sample.Show()", A & "Show()"}.Concat(lines).Concat({A & "Hide()"})),
+             Function()
+                 said.AddRange(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).SelectMany(Function(f) f.Controls.OfType(Of Label)()).
+                                   Select(Function(l) l.Text).Where(Function(t) t <> "" AndAlso Not said.Contains(t)).ToList())
+                 Return Slot() IsNot Nothing AndAlso Not Slot().ActorControl.Visible
+             End Function)
+        Assert.Equal({"11", "Passed!", "75", "read from a file", "Sample Agent", "Playing Actor"}, said)
+    End Sub
 
-        ' Each snippet as the Agent window's Insert SELNENEX Function menu puts it into its text box.
-        Dim box = Find(Of TextBox)(Child(Of Form3Agent)(_toolkit), "TextBox1")
-        Dim functions = box.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = "Insert SELNENEX Function")
-        Dim expanded = Function(title As String)
-                           box.Text = ""
-                           functions.DropDownItems.OfType(Of ToolStripMenuItem)().Single(Function(i) i.Text = title).PerformClick()
-                           Return SelnenexRuntime.ExpandFunctions(box.Text, Nothing, Nothing, Nothing)
-                       End Function
-        Assert.Equal({"11", "Passed!", "75", "read from a file", "Sample Agent"},
-                     {"Math", "If / Condition", "Number Variable", "Read File", "Agent Property"}.Select(expanded))
+    ''' <summary>What the Agent characters on screen say (the stand-in's window keeps it in _text).</summary>
+    Private Shared Function AgentSays() As List(Of String)
+        Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "CharacterWindow" AndAlso f.Visible).
+            Select(Function(f) CStr(f.GetType().GetField("_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub ARecordedAgentSpeakLineHoldingChooseSpeaksOneOfTheChoices()
+        AddAgentCharacter()
+        Dim agent = Child(Of Form3Agent)(_toolkit)
+        Find(Of Button)(agent, "RefreshCharComboBtn").PerformClick()
+        Find(Of ComboBox)(agent, "CharComboBox").SelectedItem = "Sample"
+        Find(Of TextBox)(agent, "TextBox1").Text = "Pick " & Snippet("Random Choice")
+        Find(Of Button)(agent, "SpeakBtn").PerformClick()
+        Assert.True(PumpUntil(Function() AgentSays().All(Function(t) t Is Nothing), 10000), "the character went on speaking")
+
+        ' Read as it is said: the Agent window waits for each request in a loop of its own.
+        Dim spoken As New List(Of String)
+        Using t As New Timer() With {.Interval = 20}
+            AddHandler t.Tick, Sub() spoken.AddRange(AgentSays().Where(Function(x) x IsNot Nothing))
+            t.Start()
+            Play(Editor(_toolkit).Text, Function() spoken.Any())
+        End Using
+        Assert.Contains(spoken.First(), {"Pick Hello!", "Pick Hi!", "Pick Howdy!"})
     End Sub
 End Class
 

@@ -129,6 +129,51 @@ Public Class WindowTests
     End Sub
 
     <Fact>
+    Public Sub OpenCharsFolderHandsTheCharactersFolderToXdgOpen()
+        ' explorer.exe in the current folder, where the README's start finds it, and an xdg-open
+        ' first on PATH that writes down the folder it was given.
+        Dim bin = NewTempFolder()
+        Dim opened = Path.Combine(bin, "opened")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "cd ""$1"" && pwd > '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit(5000)
+        Dim path0 = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & path0)
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "explorer.exe"), "explorer.exe")
+            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "OpenCHARSFolderToolStripMenuItem").PerformClick()))
+
+            Assert.True(PumpUntil(Function() File.Exists(opened) AndAlso File.ReadAllText(opened) <> "", 15000), "xdg-open was not given a folder")
+            Assert.Equal(Path.GetFullPath(AgentCharsFolder), File.ReadAllText(opened).Trim())
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path0)
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AgentPropertiesViewerFromTheWelcomeTileOpensACharacterWithAClickOnOpenFile()
+        Dim character = Path.Combine(NewTempFolder(), "Tile.acs")
+        File.WriteAllLines(character, {"Name: Tile"})
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Item(toolkit, "WelcomeWindowToolStripMenuItem").PerformClick()
+            DoubleClick(Find(Of PictureBox)(Application.OpenForms.OfType(Of StartupWindow)().Single(), "PictureBox8"))
+            Dim viewer = Child(Of AgentPreviewForm)(toolkit)
+            Dim openButton = Find(Of Button)(viewer, "OpenACSButton")
+            ' A click lands on the control in front at that point.
+            Assert.Same(openButton, openButton.Parent.GetChildAtPoint(openButton.Location + New Size(openButton.Width \ 2, openButton.Height \ 2)))
+
+            Assert.Empty(ClosingDialogs(Sub() openButton.PerformClick(), fileName:=character))
+            Assert.Equal("Tile", Find(Of TextBox)(viewer, "NameTextbox").Text)
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AgentPropertiesViewerInstallCopiesTheCharacterIntoTheCharactersFolder()
         Dim source = Path.Combine(NewTempFolder(), "Installed.acs")
         File.WriteAllLines(source, {"Name: Installed", "Width: 64", "Height: 64"})

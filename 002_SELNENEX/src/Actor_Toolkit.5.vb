@@ -380,7 +380,7 @@ Partial Public Class Actor_Toolkit
         Try
             ' Any failure here, not just a missing folder, is reported as Agent not being
             ' installed.
-            Process.Start("C:\WINDOWS\MSAGENT\CHARS")
+            Process.Start("explorer.exe", """" & IO.Path.Combine("C:\Windows\msagent", "chars") & """")
         Catch ex As Exception
             MsgBox("Microsoft Agent was not detected on this system. Please install Microsoft Agent before proceding.")
         End Try

@@ -403,6 +403,7 @@ Partial Class AgentPreviewForm
         '
         'GroupBox2
         '
+        Me.GroupBox2.Controls.Add(Me.OpenACSButton)
         Me.GroupBox2.Controls.Add(Me.Button2)
         Me.GroupBox2.Controls.Add(Me.Button1)
         Me.GroupBox2.Controls.Add(Me.FrontierRgnwndControl1)
@@ -430,7 +431,6 @@ Partial Class AgentPreviewForm
         Me.GroupBox2.Controls.Add(Me.HeightTextbox)
         Me.GroupBox2.Controls.Add(Me.GUIDTextbox)
         Me.GroupBox2.Controls.Add(Me.FrontierLabelControl8)
-        Me.GroupBox2.Controls.Add(Me.OpenACSButton)
         Me.GroupBox2.Controls.Add(Me.FrontierLabelControl7)
         Me.GroupBox2.Controls.Add(Me.FrontierLabelControl6)
         Me.GroupBox2.Location = New System.Drawing.Point(12, 12)
