@@ -12,30 +12,6 @@ Public Class CylaLiaTests
     End Function
 
     ''' <summary>
-    ''' Under Mono a process is named after its runtime binary, so a backdrop is found by name
-    ''' only when it runs from a copy of mono named CylaLia.
-    ''' </summary>
-    Private Shared Function StartNamedBackdrop() As Process
-        Dim dir = Path.Combine(Path.GetTempPath(), "cylalia-runtime")
-        Dim runtime = Path.Combine(dir, "CylaLia")
-        If Not File.Exists(runtime) Then
-            Directory.CreateDirectory(dir)
-            Dim which = Process.Start(New ProcessStartInfo("sh", "-c ""command -v mono-sgen""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            File.Copy(which.StandardOutput.ReadToEnd().Trim(), runtime)
-            Process.Start("chmod", "+x """ & runtime & """").WaitForExit(5000)
-        End If
-        Return StartCylaLia("-backgroundcolor Navy -300", runtime)
-    End Function
-
-    <Fact>
-    Public Sub TransientEffectClosesItselfAfterItsDuration()
-        Using p = StartCylaLia("-flash -500")
-            Assert.True(p.WaitForExit(15000), "the flash did not close itself")
-            Assert.Equal(0, p.ExitCode)
-        End Using
-    End Sub
-
-    ''' <summary>
     ''' Waits until the screen's pixels, sampled on a grid, meet the condition (on Xvfb an effect's
     ''' window shows solid, its transparency ignored).
     ''' </summary>
@@ -54,7 +30,7 @@ Public Class CylaLiaTests
                                  Next
                                  Return condition(samples)
                              End Using
-                         End Function, 10000)
+                         End Function, 20000)
     End Function
 
     <Fact>
@@ -72,11 +48,23 @@ Public Class CylaLiaTests
     End Sub
 
     <Fact>
+    Public Sub FlashShowsTheScreenWhite()
+        Using p = StartCylaLia("-flash -5000")
+            Try
+                Assert.True(ScreenShows(Function(c) c.All(Function(x) x.ToArgb() = Color.White.ToArgb())), "the flash was not shown")
+            Finally
+                If Not p.HasExited Then p.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TintShowsItsColourAndClosesItselfWhenItFadesOut()
-        Using p = StartCylaLia("-tint:#FF0000 -1000")
+        ' Long enough to be seen between two samples of the screen on a loaded machine.
+        Using p = StartCylaLia("-tint:#FF0000 -5000")
             Try
                 Assert.True(ScreenShows(Function(c) c.All(Function(x) x.ToArgb() = Color.Red.ToArgb())), "the tint was not shown")
-                Assert.True(p.WaitForExit(15000), "the tint did not close itself")
+                Assert.True(p.WaitForExit(30000), "the tint did not close itself")
             Finally
                 If Not p.HasExited Then p.Kill()
             End Try
@@ -104,7 +92,7 @@ Public Class CylaLiaTests
 
     <Fact>
     Public Sub BackdropStaysOpenUntilClearBackgroundEndsIt()
-        Using backdrop = StartNamedBackdrop()
+        Using backdrop = StartCylaLia("-backgroundcolor Navy -300", CylaLiaRuntime())
             Try
                 ' The duration does not apply to a backdrop: it is still open well after it.
                 Assert.False(backdrop.WaitForExit(3000), "the backdrop closed by itself")

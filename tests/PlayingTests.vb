@@ -20,7 +20,7 @@ Public Class PlayingTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         CloseToolkit(_toolkit)
-        For Each id In CylaLiaRuns().Keys
+        For Each id In Backdrops().Concat(CylaLiaRuns().Keys)
             Try
                 Process.GetProcessById(id).Kill()
             Catch
@@ -56,38 +56,31 @@ Public Class PlayingTests
         File.WriteAllLines(Path.Combine("C:\Windows\msagent", "chars", "Sample.acs"), {"Name: Sample Agent", "Width: 64", "Height: 64"})
     End Sub
 
-    ''' <summary>Copies files of the program's build output beside the program where they are missing.</summary>
-    Private Sub CopyBesideProgram(ParamArray names As String())
-        For Each name In names
-            If ToolkitSupport.CopyBesideProgram(name) Then _copied.Add(Path.Combine(Application.StartupPath, name))
-        Next
-    End Sub
-
-    ''' <summary>CylaLia.exe beside the program; the other libraries it needs are there already.</summary>
-    Private Sub CopyCylaLiaBesideProgram()
-        CopyBesideProgram("CylaLia.exe", "CylaLia.exe.config", "System.Resources.Extensions.dll")
+    ''' <summary>Copies a file of the program's build output beside the program where it is missing.</summary>
+    Private Sub CopyBesideProgram(name As String, Optional target As String = Nothing)
+        If ToolkitSupport.CopyBesideProgram(name, target) Then _copied.Add(Path.Combine(Application.StartupPath, If(target, name)))
     End Sub
 
     ''' <summary>
-    ''' The arguments of each running CylaLia.exe from beside the program that this process started
-    ''' (under Mono named after the runtime, so found by its command line).
+    ''' CylaLia beside the program as the README's start sets it up: the real assembly as
+    ''' CylaLia.real.exe, the launcher as CylaLia.exe and a copy of mono named CylaLia, so that its
+    ''' effects run as processes named CylaLia. The other libraries it needs are there already.
     ''' </summary>
+    Private Sub SetUpCylaLia()
+        CopyBesideProgram("CylaLia.exe", "CylaLia.real.exe")
+        CopyBesideProgram("CylaLiaLauncher.exe", "CylaLia.exe")
+        CopyBesideProgram(CylaLiaRuntime(), "CylaLia")
+        CopyBesideProgram("System.Resources.Extensions.dll")
+    End Sub
+
+    ''' <summary>The arguments of each CylaLia.exe run (the launcher) that this process started.</summary>
     Private Shared Function CylaLiaRuns() As Dictionary(Of Integer, String)
-        Dim exe = Path.Combine(Application.StartupPath, "CylaLia.exe")
-        Dim self = Process.GetCurrentProcess().Id.ToString()
-        Dim runs As New Dictionary(Of Integer, String)
-        For Each proc In Directory.GetDirectories("/proc")
-            Try
-                Dim stat = File.ReadAllText(Path.Combine(proc, "stat"))
-                Dim args = File.ReadAllText(Path.Combine(proc, "cmdline")).TrimEnd(ChrW(0)).Split(ChrW(0)).ToList()
-                Dim at = args.IndexOf(exe)
-                If at >= 0 AndAlso stat.Substring(stat.LastIndexOf(")"c) + 2).Split(" "c)(1) = self Then
-                    runs(CInt(Path.GetFileName(proc))) = String.Join(" ", args.Skip(at + 1))
-                End If
-            Catch
-            End Try
-        Next
-        Return runs
+        Return OwnRuns("CylaLia.exe")
+    End Function
+
+    ''' <summary>The backdrops running now: the real CylaLia that a launcher started with -backgroundcolor.</summary>
+    Private Shared Function Backdrops() As List(Of Integer)
+        Return Runs("CylaLia.real.exe", CylaLiaRuns().Keys).Where(Function(r) r.Value.StartsWith("-backgroundcolor")).Select(Function(r) r.Key).ToList()
     End Function
 
     ''' <summary>Adds the arguments of the CylaLia runs going now to seen; True once one had these.</summary>
@@ -125,20 +118,23 @@ Public Class PlayingTests
 
     <Fact>
     Public Sub ScreenSoundBackgroundAndEffectLinesPlay()
-        CopyCylaLiaBesideProgram()
+        SetUpCylaLia()
         Dim sound = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sounds", "APPLAUSE.wav")
         Dim tinted = Function() Application.OpenForms.OfType(Of ScreenTintWindow)().Any()
-        Dim wasTinted = False
+        Dim wasTinted = False, backdropRan = False
         Dim seen As New HashSet(Of String)
         Dim dialogs = Play(String.Join(vbLf, {"ScreenEffect.Tint(""Red"", 120, 0)", "SoundEffect.Play(""" & sound & """)", "Background.Color(""Navy"")",
                                              "SELNENEX.Effect(""flash"", 300, True)", "Background.Clear()", "ScreenEffect.ClearTint()"}),
                            Function()
                                wasTinted = wasTinted OrElse tinted()
+                               backdropRan = backdropRan OrElse Backdrops().Any()
                                Return Sees(seen, "-clearbackground") AndAlso Not tinted()
                            End Function)
         Assert.Empty(dialogs)
         Assert.True(wasTinted, "no tint showed")
         Assert.Equal({"-backgroundcolor Navy", "-clearbackground", "-flash -300"}, seen.OrderBy(Function(s) s))
+        Assert.True(backdropRan, "no backdrop ran")
+        Assert.True(PumpUntil(Function() Not Backdrops().Any(), 10000), "Background.Clear() did not end the backdrop")
     End Sub
 
     <Fact>
@@ -169,6 +165,14 @@ Public Class PlayingTests
         Item(_toolkit, "BtnStopScript").PerformClick()
         PumpUntil(Function() False, 2000)
         Assert.NotEqual(New Point(300, 200), Slot().Location)
+    End Sub
+
+    <Fact>
+    Public Sub StopScriptEndsARunningBackdrop()
+        SetUpCylaLia()
+        Play("Background.Color(""Navy"")", Function() Backdrops().Any())
+        Item(_toolkit, "StopScriptToolStripMenuItem").PerformClick()
+        Assert.True(PumpUntil(Function() Not Backdrops().Any(), 10000), "Stop Script did not end the backdrop")
     End Sub
 
     <Fact>
@@ -207,17 +211,23 @@ Public Class PlayingTests
     <Fact>
     Public Sub TourPlaysTourAtsFromBesideTheProgramToItsEnd()
         CopyBesideProgram("TOUR.ATS")
-        CopyCylaLiaBesideProgram()
+        SetUpCylaLia()
         ' The tour's sound is named from the current folder, the program's own in the README's start.
         Directory.CreateDirectory("Sounds")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Sounds", "APPLAUSE.wav"), Path.Combine("Sounds", "APPLAUSE.wav"))
         Dim seen As New HashSet(Of String)
+        Dim backdropRan = False
         Assert.Empty(ClosingDialogs(Sub()
                                         Item(_toolkit, "ToolStripButton2").PerformClick()
-                                        Assert.True(PumpUntil(Function() Sees(seen, "-clearbackground"), 30000), "the tour did not reach its end")
+                                        Assert.True(PumpUntil(Function()
+                                                                  backdropRan = backdropRan OrElse Backdrops().Any()
+                                                                  Return Sees(seen, "-clearbackground")
+                                                              End Function, 30000), "the tour did not reach its end")
                                     End Sub))
         Assert.Equal(File.ReadAllText(Path.Combine(Application.StartupPath, "TOUR.ATS")), Editor(_toolkit).Text)
         Assert.Equal({"-backgroundcolor Navy", "-clearbackground", "-confetti -3000"}, seen.OrderBy(Function(s) s))
+        Assert.True(backdropRan, "no backdrop ran")
+        Assert.True(PumpUntil(Function() Not Backdrops().Any(), 10000), "the tour's end did not end its backdrop")
     End Sub
 
     ''' <summary>The snippet that the Agent window's Insert SELNENEX Function menu puts into its Speak box.</summary>

@@ -89,14 +89,56 @@ Public Module ToolkitSupport
     End Function
 
     ''' <summary>
-    ''' Copies a file of the program's build output beside the program (the test host's folder)
-    ''' when it is missing there; True when it copied it.
+    ''' Copies a file of the program's build output (or a file named by its whole path) beside the
+    ''' program (the test host's folder), under target when given, when it is missing there; True
+    ''' when it copied it.
     ''' </summary>
-    Public Function CopyBesideProgram(name As String) As Boolean
-        Dim target = Path.Combine(Application.StartupPath, name)
+    Public Function CopyBesideProgram(name As String, Optional target As String = Nothing) As Boolean
+        target = Path.Combine(Application.StartupPath, If(target, name))
         If File.Exists(target) Then Return False
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, name), target)
         Return True
+    End Function
+
+    ''' <summary>
+    ''' The processes that one of parents started from that file beside the program (under Mono
+    ''' named after the runtime, so found by their command lines), each with its arguments.
+    ''' </summary>
+    Public Function Runs(program As String, parents As IEnumerable(Of Integer)) As Dictionary(Of Integer, String)
+        Dim exe = Path.Combine(Application.StartupPath, program)
+        Dim found As New Dictionary(Of Integer, String)
+        For Each proc In Directory.GetDirectories("/proc")
+            Try
+                Dim stat = File.ReadAllText(Path.Combine(proc, "stat"))
+                Dim args = File.ReadAllText(Path.Combine(proc, "cmdline")).TrimEnd(ChrW(0)).Split(ChrW(0)).ToList()
+                Dim at = args.IndexOf(exe)
+                If at >= 0 AndAlso parents.Contains(CInt(stat.Substring(stat.LastIndexOf(")"c) + 2).Split(" "c)(1))) Then
+                    found(CInt(Path.GetFileName(proc))) = String.Join(" ", args.Skip(at + 1))
+                End If
+            Catch
+            End Try
+        Next
+        Return found
+    End Function
+
+    ''' <summary>The processes that this process started from that file beside the program.</summary>
+    Public Function OwnRuns(program As String) As Dictionary(Of Integer, String)
+        Return Runs(program, {Process.GetCurrentProcess().Id})
+    End Function
+
+    ''' <summary>
+    ''' A copy of mono named CylaLia: under Mono a process is named after its runtime binary, so
+    ''' CylaLia run by it is found by that name, as -clearbackground and Stop Script find it.
+    ''' </summary>
+    Public Function CylaLiaRuntime() As String
+        Dim runtime = Path.Combine(Path.GetTempPath(), "cylalia-runtime", "CylaLia")
+        If Not File.Exists(runtime) Then
+            Directory.CreateDirectory(Path.GetDirectoryName(runtime))
+            Dim which = Process.Start(New ProcessStartInfo("sh", "-c ""command -v mono-sgen""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            File.Copy(which.StandardOutput.ReadToEnd().Trim(), runtime)
+            Process.Start("chmod", "+x """ & runtime & """").WaitForExit(5000)
+        End If
+        Return runtime
     End Function
 
     Public Function Child(Of T As Form)(toolkit As Actor_Toolkit) As T

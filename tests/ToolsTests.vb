@@ -211,4 +211,36 @@ Public Class ToolsTests
             CloseToolkit(toolkit)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub DecompilerModuleDownloadsInstallsAndStartsTheDecompiler()
+        ' The module goes into a new configuration folder; the download stand-in listens on a free
+        ' loopback port and is reached as the HTTP proxy, as in the README's start.
+        Dim config = NewTempFolder()
+        Dim exe = Path.Combine(config, "SELNENEX", "Modules", "MSAgentDecompile", "DecompileMSAgent.exe")
+        Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Dim port = DirectCast(free.LocalEndpoint, Net.IPEndPoint).Port
+        free.Stop()
+        Dim site = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "site", "DownloadSite.exe") & """ " & port) With {
+                                 .UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            Assert.True(site.StandardOutput.ReadLineAsync().Wait(15000), "the download stand-in did not start")
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+            Environment.SetEnvironmentVariable("http_proxy", "http://127.0.0.1:" & port)
+            StartToolkit(toolkit)
+            Assert.Equal({"Module Not Detected", "Download Complete"}, ClosingDialogs(Sub() OpenTool(toolkit, "Decompiler (Module)"), DialogResult.Yes))
+
+            Assert.True(PumpUntil(Function() OwnRuns(exe).Any(), 15000), "the decompiler was not started")
+        Finally
+            For Each id In OwnRuns(exe).Keys
+                Process.GetProcessById(id).Kill()
+            Next
+            site.Kill()
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Nothing)
+            Environment.SetEnvironmentVariable("http_proxy", Nothing)
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
 End Class

@@ -194,8 +194,10 @@ Public Class WindowTests
             Assert.Equal(File.ReadAllText(source), File.ReadAllText(target))
         Finally
             CloseToolkit(toolkit)
-            ' The installer waits on its own message box.
-            Process.Start("pkill", "-f UCSHACSInstaller.exe").WaitForExit(5000)
+            ' The installer that the program started waits on its own message box.
+            For Each id In OwnRuns("UCSHACSInstaller.exe").Keys
+                Process.GetProcessById(id).Kill()
+            Next
         End Try
     End Sub
 

@@ -24,8 +24,7 @@ Public Class About
     End Sub
 
     Private Sub PictureBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox3.Click
-        ' A web address opens in the default browser because .NET Framework shell-executes by
-        ' default.
+        ' explorer.exe, given a web address, opens it in the default browser.
         System.Diagnostics.Process.Start("explorer.exe", "https://selriro.com")
     End Sub
 

@@ -461,7 +461,7 @@ Partial Public Class Actor_Toolkit
         _stage.AppendScriptLine = Sub(line) _scriptForm.AppendLine(line)
 
         _stage.ShouldRecord = Function()
-                                  ' This is checked on each call, so _scriptForm and _engine must
+                                  ' This is checked on each call, so _scriptForm and _runner must
                                   ' exist before the stage records anything. Nothing is recorded
                                   ' during playback, so played lines are not appended back into
                                   ' the script.
