@@ -145,10 +145,11 @@ Public Class ToolkitTests
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
+            Dim bounds = Child(Of ScriptForm)(toolkit).Bounds
             Child(Of ScriptForm)(toolkit).Close()
             Item(toolkit, "CloseAllToolStripMenuItem").PerformClick()
             OpenTool(toolkit, "Script")
-            Assert.Equal(FormWindowState.Normal, Child(Of ScriptForm)(toolkit).WindowState)
+            Assert.Equal((FormWindowState.Normal, bounds), (Child(Of ScriptForm)(toolkit).WindowState, Child(Of ScriptForm)(toolkit).Bounds))
 
             Editor(toolkit).Text = "Actor_A.Show()" & vbLf & "Actor_A.Hide()"
             Assert.Equal("1 of 2", Item(toolkit, "ToolStripStatusLabel2").Text)

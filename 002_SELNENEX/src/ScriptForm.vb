@@ -50,6 +50,22 @@ Public Class ScriptForm
         End Select
     End Sub
 
+    ' The window's bounds in the normal state, and its state at its last move or resize: Mono gives
+    ' an MDI child that comes back from its minimised bar the size of that bar, so the bounds are put
+    ' back when it returns to the normal state.
+    Private _normalBounds As Rectangle
+    Private _lastState As FormWindowState
+
+    Private Sub ScriptForm_Resize(sender As Object, e As EventArgs) Handles Me.Resize, Me.Move
+        Dim restored = _lastState <> FormWindowState.Normal AndAlso WindowState = FormWindowState.Normal
+        _lastState = WindowState
+        If restored Then
+            Bounds = _normalBounds
+        ElseIf WindowState = FormWindowState.Normal Then
+            _normalBounds = Bounds
+        End If
+    End Sub
+
     ' The backup is written once the text has stopped changing for the timer's interval.
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
         BackupTimer.Stop()
