@@ -161,24 +161,35 @@ Public Class ToolkitTests
         End Try
     End Sub
 
+    ' Keys reach the editor as a key press does: characters through its window procedure,
+    ' shortcuts through its ProcessCmdKey.
+    Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+
+    ''' <summary>The Script window's editor, its window active and the editor focused.</summary>
+    Private Shared Function FocusedEditor(toolkit As Actor_Toolkit) As ScintillaNET.Scintilla
+        Dim box = Editor(toolkit)
+        box.FindForm().Activate()
+        box.Focus()
+        Assert.True(PumpUntil(Function() toolkit.ActiveMdiChild Is box.FindForm(), 2000))
+        Return box
+    End Function
+
+    Private Shared Sub Press(box As Control, key As Keys)
+        GetType(Control).GetMethod("ProcessCmdKey", Flags).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
+    End Sub
+
     <Fact>
     Public Sub TypingUndoesAndRedoesByKeyAndAReplaceAllUndoesInOneStep()
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
-            Dim box = Editor(toolkit)
-            box.FindForm().Activate()
-            box.Focus()
-            Assert.True(PumpUntil(Function() toolkit.ActiveMdiChild Is box.FindForm(), 2000))
-            ' Keys reach the editor as a key press does: characters through its window procedure,
-            ' shortcuts through its ProcessCmdKey.
-            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim box = FocusedEditor(toolkit)
             Dim type = Sub(chars As String)
                            For Each c In chars
-                               GetType(Control).GetMethod("WndProc", flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+                               GetType(Control).GetMethod("WndProc", Flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
                            Next
                        End Sub
-            Dim press = Sub(key As Keys) GetType(Control).GetMethod("ProcessCmdKey", flags).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
+            Dim press = Sub(key As Keys) ToolkitTests.Press(box, key)
             Dim shown = Function() box.Text.Replace(vbCr, "")
 
             type("Actor_A.Show()" & vbCr & "Actor_A.Hide()")
@@ -212,11 +223,8 @@ Public Class ToolkitTests
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
-            Dim box = Editor(toolkit)
-            box.FindForm().Activate()
-            box.Focus()
-            Assert.True(PumpUntil(Function() toolkit.ActiveMdiChild Is box.FindForm(), 2000))
-            Dim press = Sub(key As Keys) GetType(Control).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
+            Dim box = FocusedEditor(toolkit)
+            Dim press = Sub(key As Keys) ToolkitTests.Press(box, key)
             Dim text = "Show" & vbLf & "alpha" & vbLf & "beta" & vbLf
             Dim pasted = text & "alpha" & vbLf & "beta" & vbLf
 
