@@ -268,18 +268,26 @@ Public Class PlayingTests
         Dim agent = Child(Of Form3Agent)(_toolkit)
         Find(Of Button)(agent, "RefreshCharComboBtn").PerformClick()
         Find(Of ComboBox)(agent, "CharComboBox").SelectedItem = "Sample"
-        Find(Of TextBox)(agent, "TextBox1").Text = "Pick " & Snippet("Random Choice")
-        Find(Of Button)(agent, "SpeakBtn").PerformClick()
-        Assert.True(PumpUntil(Function() AgentSays().All(Function(t) t Is Nothing), 10000), "the character went on speaking")
 
         ' Read as it is said: the Agent window waits for each request in a loop of its own.
         Dim spoken As New List(Of String)
         Using t As New Timer() With {.Interval = 20}
-            AddHandler t.Tick, Sub() spoken.AddRange(AgentSays().Where(Function(x) x IsNot Nothing))
+            AddHandler t.Tick, Sub() spoken.AddRange(AgentSays().Where(Function(x) x IsNot Nothing AndAlso Not spoken.Contains(x)))
             t.Start()
-            Play(Editor(_toolkit).Text, Function() spoken.Any())
+            ' Live, and then played: a Choose whose first option is left empty, then the menu's snippet.
+            For Each line In {"It is a SELNENEX.Choose("""",""really "",""very "")nice day", "Pick " & Snippet("Random Choice")}
+                Find(Of TextBox)(agent, "TextBox1").Text = line
+                Find(Of Button)(agent, "SpeakBtn").PerformClick()
+                Assert.True(PumpUntil(Function() AgentSays().All(Function(x) x Is Nothing), 10000), "the character went on speaking")
+            Next
+            Dim live = spoken.ToList()
+            spoken.Clear()
+            Play(Editor(_toolkit).Text, Function() spoken.Count = 2)
+            For Each said In {live, spoken}
+                Assert.Contains(said(0), {"It is a nice day", "It is a really nice day", "It is a very nice day"})
+                Assert.Contains(said(1), {"Pick Hello!", "Pick Hi!", "Pick Howdy!"})
+            Next
         End Using
-        Assert.Contains(spoken.First(), {"Pick Hello!", "Pick Hi!", "Pick Howdy!"})
     End Sub
 End Class
 
