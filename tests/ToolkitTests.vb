@@ -145,11 +145,21 @@ Public Class ToolkitTests
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
-            Dim bounds = Child(Of ScriptForm)(toolkit).Bounds
-            Child(Of ScriptForm)(toolkit).Close()
-            Item(toolkit, "CloseAllToolStripMenuItem").PerformClick()
-            OpenTool(toolkit, "Script")
-            Assert.Equal((FormWindowState.Normal, bounds), (Child(Of ScriptForm)(toolkit).WindowState, Child(Of ScriptForm)(toolkit).Bounds))
+            Dim script = Child(Of ScriptForm)(toolkit)
+            Dim bounds = script.Bounds
+            Dim windows = DirectCast(Item(toolkit, "WindowsMenu"), ToolStripMenuItem)
+            ' Brought back by the Windows menu's entry for it, and by the tools list.
+            For Each bringBack In {Sub()
+                                       windows.ShowDropDown()
+                                       windows.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text.EndsWith(" Script")).PerformClick()
+                                   End Sub,
+                                   Sub() OpenTool(toolkit, "Script")}
+                script.Close()
+                Item(toolkit, "CloseAllToolStripMenuItem").PerformClick()
+                Assert.Equal(FormWindowState.Minimized, script.WindowState)
+                bringBack()
+                Assert.Equal((FormWindowState.Normal, bounds), (script.WindowState, script.Bounds))
+            Next
 
             Editor(toolkit).Text = "Actor_A.Show()" & vbLf & "Actor_A.Hide()"
             Assert.Equal("1 of 2", Item(toolkit, "ToolStripStatusLabel2").Text)
@@ -176,6 +186,23 @@ Public Class ToolkitTests
 
     Private Shared Sub Press(box As Control, key As Keys)
         GetType(Control).GetMethod("ProcessCmdKey", Flags).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
+    End Sub
+
+    <Fact>
+    Public Sub TheFirstKeyAfterAScriptOpensFromTheRecentListGoesInAtTheCaret()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim ats = Path.Combine(NewTempFolder(), "opened.ats")
+            File.WriteAllText(ats, "Actor_A.Show()" & vbLf & "Actor_A.Hide()")
+            toolkit.OpenRecentScript(ats)
+            Dim box = FocusedEditor(toolkit)
+            Dim caret = box.SelectionStart
+            GetType(Control).GetMethod("WndProc", Flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW("M"c)), IntPtr.Zero)})
+            Assert.Equal(File.ReadAllText(ats).Insert(caret, "M"), box.Text)
+        Finally
+            CloseToolkit(toolkit)
+        End Try
     End Sub
 
     <Fact>

@@ -66,6 +66,13 @@ Public Class ScriptForm
         End If
     End Sub
 
+    ' The Windows menu's entry for this window brings it back from its minimised bar, as on Windows:
+    ' Mono's entry only activates the child.
+    Private Sub ScriptForm_Load(sender As Object, e As EventArgs) Handles Me.Load
+        AddHandler MdiParent.MainMenuStrip.MdiWindowListItem.DropDownItemClicked,
+            Sub(s, a) If a.ClickedItem.Text.EndsWith(" " & Text) AndAlso WindowState = FormWindowState.Minimized Then WindowState = FormWindowState.Normal
+    End Sub
+
     ' The backup is written once the text has stopped changing for the timer's interval.
     Private Sub TextBox1_TextChanged(sender As Object, e As EventArgs) Handles TextBox1.TextChanged
         BackupTimer.Stop()

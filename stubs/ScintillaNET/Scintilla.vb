@@ -15,8 +15,17 @@ Namespace Global.ScintillaNET
         Public Sub New()
             Multiline = True
             AcceptsReturn = True
+            AcceptsTab = True
             ScrollBars = System.Windows.Forms.ScrollBars.Vertical
             MaxLength = Integer.MaxValue
+        End Sub
+
+        ' The control keeps its selection when it gets the focus: Mono's TextBox selects the whole of
+        ' a text set in code when a focus comes that no click brought.
+        Protected Overrides Sub OnGotFocus(e As EventArgs)
+            Dim start = SelectionStart, length = SelectionLength
+            MyBase.OnGotFocus(e)
+            Me.Select(start, length)
         End Sub
 
         ' The span that SearchInTarget searches and ReplaceTarget replaces.
@@ -101,6 +110,8 @@ Namespace Global.ScintillaNET
                 _groupHasStep = _grouping
             End If
             MyBase.OnTextChanged(e)
+            ' Mono's TextBox repaints only some of the lines that a change of several lines moves.
+            Invalidate()
         End Sub
 
         ' Ctrl+Z undoes in the editor itself, as in the control this stands in for: Mono offers a
