@@ -190,8 +190,8 @@ Public Class WindowTests
             viewer.LoadPreviewCharacter(source)
             Assert.Equal({"Install Character"}, ClosingDialogs(Sub() Find(Of Button)(viewer, "Button2").PerformClick(), DialogResult.Yes))
 
-            Assert.True(PumpUntil(Function() File.Exists(target), 15000), "the installer did not copy the character")
-            Assert.Equal(File.ReadAllText(source), File.ReadAllText(target))
+            ' Read once whole: the installer's copy is there before its text is.
+            Assert.True(PumpUntil(Function() File.Exists(target) AndAlso File.ReadAllText(target) = File.ReadAllText(source), 15000), "the installer did not copy the character")
         Finally
             CloseToolkit(toolkit)
             ' The installer that the program started waits on its own message box.
