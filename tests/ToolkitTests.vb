@@ -188,6 +188,12 @@ Public Class ToolkitTests
         GetType(Control).GetMethod("ProcessCmdKey", Flags).Invoke(box, {Message.Create(box.Handle, &H100, New IntPtr(key And Keys.KeyCode), IntPtr.Zero), key})
     End Sub
 
+    Private Shared Sub TypeChars(box As Control, chars As String)
+        For Each c In chars
+            GetType(Control).GetMethod("WndProc", Flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+        Next
+    End Sub
+
     <Fact>
     Public Sub TheFirstKeyAfterAScriptOpensFromTheRecentListGoesInAtTheCaret()
         Dim toolkit As Actor_Toolkit = Nothing
@@ -198,7 +204,7 @@ Public Class ToolkitTests
             toolkit.OpenRecentScript(ats)
             Dim box = FocusedEditor(toolkit)
             Dim caret = box.SelectionStart
-            GetType(Control).GetMethod("WndProc", Flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW("M"c)), IntPtr.Zero)})
+            TypeChars(box, "M")
             Assert.Equal(File.ReadAllText(ats).Insert(caret, "M"), box.Text)
         Finally
             CloseToolkit(toolkit)
@@ -211,15 +217,10 @@ Public Class ToolkitTests
         Try
             StartToolkit(toolkit)
             Dim box = FocusedEditor(toolkit)
-            Dim type = Sub(chars As String)
-                           For Each c In chars
-                               GetType(Control).GetMethod("WndProc", Flags).Invoke(box, {Message.Create(box.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
-                           Next
-                       End Sub
             Dim press = Sub(key As Keys) ToolkitTests.Press(box, key)
             Dim shown = Function() box.Text.Replace(vbCr, "")
 
-            type("Actor_A.Show()" & vbCr & "Actor_A.Hide()")
+            TypeChars(box, "Actor_A.Show()" & vbCr & "Actor_A.Hide()")
             press(Keys.Control Or Keys.Z)
             Assert.Equal("Actor_A.Show()" & vbLf, shown())
             press(Keys.Control Or Keys.Z)
