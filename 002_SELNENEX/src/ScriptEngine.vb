@@ -78,12 +78,15 @@ Public Class ScriptEngine
         _busy = True
         Try
             If _waiting Then
+                ' One reading of the clock both places a gliding slot and ends the wait, so a move
+                ' that ends has reached its target.
+                Dim elapsed = _clock.ElapsedMilliseconds
                 If _moveSlot IsNot Nothing Then
-                    Dim t = If(_timeoutMs <= 0, 1.0, Math.Min(1.0, _clock.ElapsedMilliseconds / _timeoutMs))
+                    Dim t = If(_timeoutMs <= 0, 1.0, Math.Min(1.0, elapsed / _timeoutMs))
                     _moveSlot.Location = New Point(CInt(_moveFrom.X + (_moveTo.X - _moveFrom.X) * t),
                                                    CInt(_moveFrom.Y + (_moveTo.Y - _moveFrom.Y) * t))
                 End If
-                If (_process IsNot Nothing AndAlso _process.HasExited) OrElse _clock.ElapsedMilliseconds >= _timeoutMs Then EndWait()
+                If (_process IsNot Nothing AndAlso _process.HasExited) OrElse elapsed >= _timeoutMs Then EndWait()
             End If
 
             While _playing AndAlso Not _waiting AndAlso Not _paused
