@@ -148,17 +148,20 @@ Public Class ToolkitTests
             Dim script = Child(Of ScriptForm)(toolkit)
             Dim bounds = script.Bounds
             Dim windows = DirectCast(Item(toolkit, "WindowsMenu"), ToolStripMenuItem)
-            ' Brought back by the Windows menu's entry for it, and by the tools list.
-            For Each bringBack In {Sub()
+            Dim byMenu As Action = Sub()
                                        windows.ShowDropDown()
                                        windows.DropDownItems.Cast(Of ToolStripItem)().Single(Function(i) i.Text.EndsWith(" Script")).PerformClick()
-                                   End Sub,
-                                   Sub() OpenTool(toolkit, "Script")}
+                                   End Sub
+            Dim byTools As Action = Sub() OpenTool(toolkit, "Script")
+            ' Brought back by the Windows menu's entry for it, and by the tools list, each also once the
+            ' tools list has brought it back before.
+            For Each bringBack In {byMenu, byTools, byMenu, byTools}
                 script.Close()
                 Item(toolkit, "CloseAllToolStripMenuItem").PerformClick()
                 Assert.Equal(FormWindowState.Minimized, script.WindowState)
+                Find(Of ListBox)(toolkit, "lstTools").Focus()
                 bringBack()
-                Assert.Equal((FormWindowState.Normal, bounds), (script.WindowState, script.Bounds))
+                Assert.Equal((FormWindowState.Normal, bounds, True), (script.WindowState, script.Bounds, Editor(toolkit).Focused))
             Next
 
             Editor(toolkit).Text = "Actor_A.Show()" & vbLf & "Actor_A.Hide()"
@@ -267,6 +270,11 @@ Public Class ToolkitTests
             Assert.Equal(pasted, box.Text)
             press(Keys.Control Or Keys.Z)
             Assert.Equal(text, box.Text)
+            ' Several lines pasted over a selection that ends before a line break.
+            box.Text = "abcdefghij" & vbLf & "k"
+            box.Select(0, 10)
+            Item(toolkit, "PasteToolStripMenuItem").PerformClick()
+            Assert.Equal(("alpha" & vbLf & "beta" & vbLf & vbLf & "k", 11), (box.Text, box.SelectionStart))
         Finally
             CloseToolkit(toolkit)
         End Try

@@ -52,7 +52,7 @@ Public Class ScriptForm
 
     ' The window's bounds in the normal state, and its state at its last move or resize: Mono gives
     ' an MDI child that comes back from its minimised bar the size of that bar, so the bounds are put
-    ' back when it returns to the normal state.
+    ' back when it returns to the normal state, and its editor gets the focus again.
     Private _normalBounds As Rectangle
     Private _lastState As FormWindowState
 
@@ -61,6 +61,7 @@ Public Class ScriptForm
         _lastState = WindowState
         If restored Then
             Bounds = _normalBounds
+            ActiveControl = TextBox1
         ElseIf WindowState = FormWindowState.Normal Then
             _normalBounds = Bounds
         End If

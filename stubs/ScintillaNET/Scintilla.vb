@@ -28,6 +28,20 @@ Namespace Global.ScintillaNET
             Me.Select(start, length)
         End Sub
 
+        ' A selection is replaced through the whole text, the new text's end becoming the caret: Mono's
+        ' TextBox throws when text of several lines replaces a selection that ends before a line break.
+        Public Overrides Property SelectedText As String
+            Get
+                Return MyBase.SelectedText
+            End Get
+            Set(value As String)
+                Dim start = SelectionStart
+                Me.Text = Me.Text.Remove(start, SelectionLength).Insert(start, value)
+                Me.Select(start + value.Length, 0)
+                ScrollToCaret()
+            End Set
+        End Property
+
         ' The span that SearchInTarget searches and ReplaceTarget replaces.
         Public Property TargetStart As Integer
         Public Property TargetEnd As Integer
