@@ -274,18 +274,21 @@ Public Class PlayingTests
         Using t As New Timer() With {.Interval = 20}
             AddHandler t.Tick, Sub() spoken.AddRange(AgentSays().Where(Function(x) x IsNot Nothing AndAlso Not spoken.Contains(x)))
             t.Start()
-            ' Live, and then played: a Choose whose first option is left empty, then the menu's snippet.
-            For Each line In {"It is a SELNENEX.Choose("""",""really "",""very "")nice day", "Pick " & Snippet("Random Choice")}
+            ' Live, and then played: a Choose whose first option is left empty, the menu's snippet, and
+            ' a Choose whose first option starts with a comma.
+            For Each line In {"It is a SELNENEX.Choose("""",""really "",""very "")nice day", "Pick " & Snippet("Random Choice"),
+                              "Hi SELNENEX.Choose("", my friend"",""!"") ok"}
                 Find(Of TextBox)(agent, "TextBox1").Text = line
                 Find(Of Button)(agent, "SpeakBtn").PerformClick()
                 Assert.True(PumpUntil(Function() AgentSays().All(Function(x) x Is Nothing), 10000), "the character went on speaking")
             Next
             Dim live = spoken.ToList()
             spoken.Clear()
-            Play(Editor(_toolkit).Text, Function() spoken.Count = 2)
+            Play(Editor(_toolkit).Text, Function() spoken.Count = 3)
             For Each said In {live, spoken}
                 Assert.Contains(said(0), {"It is a nice day", "It is a really nice day", "It is a very nice day"})
                 Assert.Contains(said(1), {"Pick Hello!", "Pick Hi!", "Pick Howdy!"})
+                Assert.Contains(said(2), {"Hi , my friend ok", "Hi ! ok"})
             Next
         End Using
     End Sub

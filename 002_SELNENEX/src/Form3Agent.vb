@@ -2568,12 +2568,13 @@ Public Class Form3Agent
         ' SELNENEX.Choose("a","b","c", ...)
         text = Regex.Replace(
             text,
-            "SELNENEX\.Choose\((?!\s*""""[^,)])(.*?)\)",
+            "SELNENEX\.Choose\((?!\s*""""(?!\s*(?:,\s*""|\))))(.*?)\)",
             Function(m)
                 ' Picks uniformly among the quoted arguments. The lazy pattern ends at the first
                 ' ")". With no quoted argument, the call expands to empty.
                 ' A call whose quotes are still doubled, inside a line's quoted argument, is left
-                ' for the pass over that argument's text; a "" before "," or ")" is an empty option.
+                ' for the pass over that argument's text; a "" before ")", or before "," and a quote,
+                ' is an empty option.
                 Dim args = ExtractQuotedArgs(m.Value)
                 If args.Count = 0 Then Return ""
                 Return args(_selnenexRandom.Next(0, args.Count))

@@ -56,7 +56,8 @@ Public Module SelnenexRuntime
             End Function, RegexOptions.IgnoreCase)
 
         ' SELNENEX.Math(5+3*2): + - * / and parentheses over numbers. A call that can't be worked
-        ' out (division by zero) stays as text.
+        ' out stays as text: a decimal divided by zero (5.0/0), where the DataTable's arithmetic
+        ' throws; a whole number divided by zero gives Infinity (0/0 gives NaN).
         text = Regex.Replace(text, "SELNENEX\.Math\(((?:[\d\s.+\-*/]|\((?<d>)|\)(?<-d>))*(?(d)(?!)))\)",
             Function(m)
                 Try
