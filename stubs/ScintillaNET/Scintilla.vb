@@ -37,8 +37,7 @@ Namespace Global.ScintillaNET
             Set(value As String)
                 Dim start = SelectionStart
                 Me.Text = Me.Text.Remove(start, SelectionLength).Insert(start, value)
-                Me.Select(start + value.Length, 0)
-                ScrollToCaret()
+                GotoPosition(start + value.Length)
             End Set
         End Property
 
