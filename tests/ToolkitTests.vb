@@ -57,6 +57,15 @@ Public Class ToolkitTests
             Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() newItem.PerformClick(), DialogResult.No))
             Assert.Equal("", Editor(toolkit).Text)
             Assert.Equal("Universal Character Scripting Helper - [New Script]", toolkit.Text)
+
+            ' The toolbar's New Script button pressed and released with the mouse asks once.
+            Editor(toolkit).Text = "Actor_A.Show()"
+            Dim at = Item(toolkit, "ToolStripButton10").Bounds.Location + New Size(5, 5)
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub()
+                                                          For Each handler In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+                                                              GetType(ToolStrip).GetMethod(handler, Flags).Invoke(Find(Of ToolStrip)(toolkit, "ToolStrip"), {New MouseEventArgs(MouseButtons.Left, 1, at.X, at.Y, 0)})
+                                                          Next
+                                                      End Sub))
         Finally
             CloseToolkit(toolkit)
         End Try
@@ -87,7 +96,7 @@ Public Class ToolkitTests
             Dim ats = Path.Combine(NewTempFolder(), "loaded.ats")
             File.WriteAllText(ats, "Actor_A.Hide()")
             Editor(toolkit).Text = "Actor_A.Show()"
-            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "LoadToolStripMenuItem").PerformClick(), fileName:=ats))
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() Item(toolkit, "LoadToolStripMenuItem").PerformClick(), DialogResult.No, fileName:=ats))
 
             Assert.Equal("Actor_A.Hide()", Editor(toolkit).Text)
             Assert.Equal("Universal Character Scripting Helper - loaded.ats", toolkit.Text)
@@ -107,7 +116,11 @@ Public Class ToolkitTests
             File.WriteAllLines(msh, {"' a comment", "BGColor ""#ff0000""", "Andy.Width = 50", "Andy.Height = 83",
                                      "Andy.MoveTo 10, 20", "Set Req = Andy.Play ""Wave""", "WaitFor Req",
                                      "Andy.Speak ""She said """"hi""""""", "Dim x", "Andy.Dance"})
-            Assert.Empty(ClosingDialogs(Sub() Item(toolkit, "LoadMSHToolStripMenuItem").PerformClick(), fileName:=msh))
+            ' A changed script is kept when the save prompt is cancelled.
+            Editor(toolkit).Text = "Actor_A.Show()"
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() Item(toolkit, "LoadMSHToolStripMenuItem").PerformClick(), fileName:=msh))
+            Assert.Equal("Actor_A.Show()", Editor(toolkit).Text)
+            Assert.Equal({"SELNENEX"}, ClosingDialogs(Sub() Item(toolkit, "LoadMSHToolStripMenuItem").PerformClick(), DialogResult.No, fileName:=msh))
 
             Assert.Equal(String.Join(vbLf, {"Background.Color(""Red"")", "Agent_Andy.SetSize(66)", "Agent_Andy.MoveTo(10, 20)",
                                             "Agent_Andy.Play(""Wave"")", "Agent_Andy.Speak(""She said \""hi\"""")", ""}),

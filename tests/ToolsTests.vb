@@ -160,7 +160,7 @@ Public Class ToolsTests
         Try
             StartToolkit(toolkit)
             For Each name In {"Alpha", "Beta"}
-                File.WriteAllLines(Path.Combine("C:\Windows\msagent", "chars", name & ".acs"), {"Name: " & name, "Width: 64", "Height: 64"})
+                File.WriteAllLines(Path.Combine("C:\Windows\msagent", "chars", name & ".acs"), {"Name: " & name, "Width: 64", "Height: 64", "Animations: Wave, Greet, Bow"})
             Next
             Dim agent = Child(Of Form3Agent)(toolkit)
             Find(Of Button)(agent, "RefreshCharComboBtn").PerformClick()
@@ -177,6 +177,20 @@ Public Class ToolsTests
 
             Assert.Equal({"Alpha", "Beta"}, shown)
             Assert.Empty(CharacterWindows())
+
+            ' A chosen character's tour plays each animation once and speaks its name, to the end
+            ' also when another character is picked while it runs.
+            Dim box = Find(Of ComboBox)(agent, "CharComboBox")
+            box.SelectedItem = "Alpha"
+            Find(Of Button)(agent, "Button1").PerformClick()
+            Dim requests = 0
+            Dim server = DirectCast(GetType(Form3Agent).GetField("_MyAgent", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(agent), AgentObjects.Agent)
+            AddHandler server.RequestComplete, Sub(r)
+                                                   requests += 1
+                                                   If requests = 3 Then box.SelectedItem = "Beta"
+                                               End Sub
+            Find(Of Button)(agent, "ShowTellBtn").PerformClick()
+            Assert.Equal(6, requests)
         Finally
             CloseToolkit(toolkit)
         End Try

@@ -199,7 +199,7 @@ Partial Public Class Actor_Toolkit
         Dim iconPath As String = IO.Path.Combine(Application.StartupPath, "ATS.ico")
 
         ' .ats -> SELNENEX.ATS.Script
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\.ats").SetValue("", "SELNENEX.ATS.Script")
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\.ats", "", "SELNENEX.ATS.Script")
 
         ' Friendly type name
         Using progKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\SELNENEX.ATS.Script")
@@ -207,18 +207,18 @@ Partial Public Class Actor_Toolkit
         End Using
 
         ' Icon
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\SELNENEX.ATS.Script\DefaultIcon").SetValue("", """" & iconPath & """")
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\SELNENEX.ATS.Script\DefaultIcon", "", """" & iconPath & """")
 
         ' Play command (double click / Enter): run the script in this window
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\SELNENEX.ATS.Script\shell\open").SetValue("", "Play")
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\SELNENEX.ATS.Script\shell\open", "", "Play")
         ' %1 is quoted so a script path containing spaces reaches the program as one argument.
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\SELNENEX.ATS.Script\shell\open\command").SetValue("", """" & exePath & """ ""%1""")
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\SELNENEX.ATS.Script\shell\open\command", "", """" & exePath & """ ""%1""")
 
         ' Edit command (right-click -> Edit): open the script in the editor, no auto-play
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\SELNENEX.ATS.Script\shell\edit").SetValue("", "Edit")
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\SELNENEX.ATS.Script\shell\edit", "", "Edit")
         ' The /edit switch is what TryAutoOpenAndPlayFromArgs checks to open a file without
         ' playing it.
-        Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Classes\SELNENEX.ATS.Script\shell\edit\command").SetValue("", """" & exePath & """ /edit ""%1""")
+        Microsoft.Win32.Registry.SetValue("HKEY_CURRENT_USER\Software\Classes\SELNENEX.ATS.Script\shell\edit\command", "", """" & exePath & """ /edit ""%1""")
 
         MessageBox.Show("ATS file association registered.")
     End Sub
@@ -403,6 +403,7 @@ Partial Public Class Actor_Toolkit
     ' New script retrieval
     Public Sub LoadScriptAts()
         If _scriptForm Is Nothing OrElse _scriptForm.IsDisposed Then Exit Sub
+        If Not ConfirmSaveIfNeeded() Then Exit Sub
 
         Using ofd As New OpenFileDialog()
             ofd.Filter = "Actor Toolkit Script (*.ATS)|*.ats|All Files (*.*)|*.*"

@@ -68,6 +68,7 @@ Partial Public Class Actor_Toolkit
     End Sub
 
     Public Sub MSHScriptOpen()
+        If Not ConfirmSaveIfNeeded() Then Exit Sub
 
         Dim dlg As New OpenFileDialog() With {
         .Title = "Open MASH Script",
@@ -129,6 +130,7 @@ Partial Public Class Actor_Toolkit
     ''' This repeats MSHScriptOpen step for step, so any change to one must be made in both.
     ''' </summary>
     Private Sub LoadMSHToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadMSHToolStripMenuItem.Click
+        If Not ConfirmSaveIfNeeded() Then Exit Sub
         Dim dlg As New OpenFileDialog() With {
             .Title = "Open MASH Script",
             .Filter = "MASH Scripts (*.msh;)|*.msh;|All Files (*.*)|*.*"

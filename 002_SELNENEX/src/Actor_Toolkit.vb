@@ -122,6 +122,7 @@ Partial Public Class Actor_Toolkit
             MessageBox.Show("This recent file no longer exists.")
             Return
         End If
+        If Not ConfirmSaveIfNeeded() Then Return
 
         ' The extension is lowercased so ".ATS" and ".ats" take the same branch.
         Dim ext = IO.Path.GetExtension(filePath).ToLowerInvariant()

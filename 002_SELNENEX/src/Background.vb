@@ -42,6 +42,7 @@ Public Class Background
                 SelectedColor = dlg.Color
 
                 ' Preview selected color.
+                If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
                 PictureBox1.Image = Nothing
                 ' The image is cleared first so that the new colour is not hidden behind it.
                 PictureBox1.BackColor = SelectedColor

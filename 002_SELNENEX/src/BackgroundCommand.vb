@@ -51,7 +51,7 @@ Public Class BackgroundCommand
             .UseShellExecute = True
         }
 
-            Process.Start(psi)
+            Process.Start(psi)?.Dispose()
 
         Catch ex As Exception
             MessageBox.Show(

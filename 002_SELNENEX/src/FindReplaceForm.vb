@@ -172,8 +172,9 @@ Public Class FindReplaceForm
     Private Function FindUp(findText As String) As Integer
         Dim text As String = Me._target.Text
         Dim comparison As StringComparison = CType(If(Me.chkMatchCase.Checked, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase), StringComparison)
-        ' One before the selection so the current match is skipped. It is clamped at 0 when the
-        ' selection starts the document.
+        ' One before the selection so the current match is skipped. A selection at the start of
+        ' the document has nothing before it.
+        If Me._target.SelectionStart = 0 Then Return -1
         Dim startIndex As Integer = Math.Max(0, Me._target.SelectionStart - 1)
 
         Return text.LastIndexOf(findText, startIndex, comparison)

@@ -1249,8 +1249,8 @@ Public Class Form3Agent
     ''' <summary>
     ''' Returns the character for id, loading it on first use, and always makes it current
     ''' (curId/curChar). Lookup order: already loaded; exact file name; a file whose MakeSafeAlias
-    ''' equals id; then charsDir\id.acs. Blank ids and missing files return Nothing. Under On Error
-    ''' Resume Next, a failing step does not stop the later ones.
+    ''' equals id; then charsDir\id.acs. Blank ids, missing files and characters that fail to load
+    ''' return Nothing. Under On Error Resume Next, a failing step does not stop the later ones.
     ''' </summary>
     Private Function EnsureLoadedById(id As String) As AgentObjects.IAgentCtlCharacterEx
         On Error Resume Next
@@ -1281,6 +1281,8 @@ Public Class Form3Agent
         Dim varID As Object = id
         MyAgent.Characters.Load(varID, acsPath)
         Dim ch = MyAgent.Characters(varID)
+        ' A character that failed to load is not kept, so a later call loads it again.
+        If ch Is Nothing Then Return Nothing
         ' Every loaded character gets the same fixed LanguageID.
         ch.LanguageID = 1033
         ApplyAgentBehaviorSettings(ch)
@@ -1656,8 +1658,8 @@ Public Class Form3Agent
 
 
     ''' <summary>
-    ''' Returns the index of the dot before a known call. Tokens are tried in list order, and the
-    ''' first one found anywhere in the line wins, not the leftmost. Index 0 is rejected, so the id
+    ''' Returns the index of the dot before a known call. Of the tokens found, the leftmost wins, so
+    ''' a call named inside the quoted text does not split the line. Index 0 is rejected, so the id
     ''' can never be empty.
     ''' </summary>
     Private Shared Function FindAgentMethodDot(line As String) As Integer
@@ -1667,12 +1669,13 @@ Public Class Form3Agent
             ".MoveTo(", ".SetSize(", ".TTSModeID", ".GestureAt("
         }
 
+        Dim best As Integer = -1
         For Each t In tokens
             Dim idx = line.IndexOf(t, StringComparison.OrdinalIgnoreCase)
-            If idx > 0 Then Return idx
+            If idx > 0 AndAlso (best < 0 OrElse idx < best) Then best = idx
         Next
 
-        Return -1
+        Return best
     End Function
 
     ''' <summary>
@@ -2204,7 +2207,8 @@ Public Class Form3Agent
     ''' </summary>
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
         _showTellRunning = False
-        _cancelWait = True
+        ' Only a running wait is cancelled, so no later wait is cut short.
+        _cancelWait = _waitingReq IsNot Nothing
         _waitingDone = True
         If Not String.IsNullOrWhiteSpace(curId) Then
             Dim ch = EnsureLoadedById(curId)
@@ -2413,7 +2417,8 @@ Public Class Form3Agent
 
         _showTellRunning = True
         Try
-            For Each itm As Object In AnimationComboBox.Items
+            ' A copy of the list, as a character picked during the tour clears the list.
+            For Each itm As Object In New ArrayList(AnimationComboBox.Items)
                 ' Exit Sub still runs the Finally.
                 If Not _showTellRunning Then Exit Sub
 
@@ -2421,8 +2426,10 @@ Public Class Form3Agent
                 If String.IsNullOrWhiteSpace(animName) Then Continue For
 
                 Try
-                    ' Keeps the visible selection on the animation being played.
+                    ' Keeps the visible selection on the animation being played, with no preview.
+                    _suppressAnimationComboEvent = True
                     AnimationComboBox.SelectedItem = animName
+                    _suppressAnimationComboEvent = False
 
                     Dim pr As Object = ch.Play(animName)
                     WaitForRequest(pr)

@@ -29,7 +29,7 @@ Partial Class PetForm
         '
         'OpenFileDialog1
         '
-        Me.OpenFileDialog1.Filter = "ACT Files (*.ACT)|*.ACT|ANI Files (*.ANI)|*.ANI" & Global.Microsoft.VisualBasic.ChrW(10)
+        Me.OpenFileDialog1.Filter = "ACT Files (*.ACT)|*.ACT|ANI Files (*.ANI)|*.ANI"
         '
         'FrontierActorControl1
         '

@@ -88,6 +88,7 @@ Public Class ScreenEffects
         If waitForExit AndAlso p IsNot Nothing Then
             p.WaitForExit()
         End If
+        p?.Dispose()
     End Sub
 
     Private Sub HideAllCurrentCharactersFromParent()

@@ -232,12 +232,9 @@ Public Class StartupWindow
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
-        ' Only a checked box writes the setting. Unchecking it afterwards leaves
-        ' EnableWelcomeWindow False.
-        If CheckBox1.Checked Then
-            My.Settings.EnableWelcomeWindow = False
-            My.Settings.Save()
-        End If
+        ' The setting follows the box, so unchecking it again keeps the welcome window enabled.
+        My.Settings.EnableWelcomeWindow = Not CheckBox1.Checked
+        My.Settings.Save()
 
     End Sub
 
@@ -267,6 +264,7 @@ Public Class StartupWindow
         Try
             CheckBox2.Checked = My.Settings.DisableActorWindowByDefault
             CheckBox3.Checked = My.Settings.EnableGuideOnStartup
+            CheckBox1.Checked = Not My.Settings.EnableWelcomeWindow
 
             Dim tips As New List(Of String) From {
                 "That SELNENEX automatically creates a backup copy of the script" & Chr(13) & Chr(10) &
