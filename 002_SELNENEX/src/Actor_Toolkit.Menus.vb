@@ -536,10 +536,6 @@ Public Class MashScriptConverter
     Private ReadOnly _widths As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _heights As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
 
-    <DllImport("user32.dll", EntryPoint:="UnregisterHotKey", SetLastError:=True)>
-    Private Shared Function UnregisterHotKey(hWnd As IntPtr, id As Integer) As Boolean
-    End Function
-
     Public Function ConvertMashToSelnenex(mashScript As String) As String
         Dim sb As New System.Text.StringBuilder()
 
