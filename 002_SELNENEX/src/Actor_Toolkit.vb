@@ -1,9 +1,7 @@
-Imports Obscur
 Imports FrontierTipService
 Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.Drawing.Text
-Imports MSScriptControl
 Imports ScintillaNET
 Imports AgentObjects
 

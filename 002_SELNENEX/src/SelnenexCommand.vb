@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports Uwol
 
 Public Class SelnenexCommand
     Inherits ScriptCommand
