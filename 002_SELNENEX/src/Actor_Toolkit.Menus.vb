@@ -50,17 +50,17 @@ Partial Public Class Actor_Toolkit
         ' A loaded tour is reset without the save prompt. Any other script must pass
         ' ConfirmSaveIfNeeded first, and a refusal leaves the workspace untouched.
         If IsTourLoaded() Then
-            ResetWorkspace2()
+            ResetWorkspace()
 
-            If My.Settings.StartWelcomeWindowWithNewFileButton = True Then
+            If My.Settings.StartWelcomeWindowWithNewFileButton Then
                 StartupWindow.Show()
             End If
 
             Return
         End If
         If ConfirmSaveIfNeeded() Then
-            ResetWorkspace2()
-            If My.Settings.StartWelcomeWindowWithNewFileButton = True Then
+            ResetWorkspace()
+            If My.Settings.StartWelcomeWindowWithNewFileButton Then
                 StartupWindow.Show()
             End If
 
@@ -480,7 +480,7 @@ Partial Public Class Actor_Toolkit
                     Exit Sub
                 End If
 
-                ResetWorkspace2()
+                ResetWorkspace()
             End If
 
             Dim tourPath As String =
@@ -510,10 +510,10 @@ Partial Public Class Actor_Toolkit
             End If
 
 
-            Dim _agent = Form3Agent.Instance
+            Dim agent = Form3Agent.Instance
             ' The tour runs even when no editor is open, and it is passed whatever
             ' Form3Agent.Instance holds, which may be Nothing.
-            _runner.RunHybrid(_stage, _agent, script)
+            _runner.RunHybrid(_stage, agent, script)
 
         Catch ex As Exception
             ' The runner is stopped on any error so a partly started tour does not keep running.

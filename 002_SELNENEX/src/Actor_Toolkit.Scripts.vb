@@ -37,9 +37,8 @@ Partial Public Class Actor_Toolkit
                     ' Hiding happens at click time, so the stage is already empty while the delay
                     ' runs.
                     _stage?.HideAllNoRecord()
-                    Dim ag = Form3Agent.Instance
-                    If ag IsNot Nothing AndAlso Not ag.IsDisposed Then
-                        ag.HideAllAgentsNoRecord()
+                    If agent IsNot Nothing AndAlso Not agent.IsDisposed Then
+                        agent.HideAllAgentsNoRecord()
                     End If
                 Catch
                 End Try
@@ -176,7 +175,7 @@ Partial Public Class Actor_Toolkit
 
     ' ATS Shortcut
     Private Sub SaveAsToolStripMenuItem_Click_1(sender As Object, e As EventArgs) Handles SaveAsToolStripMenuItem.Click
-        Call SaveScriptAts()
+        SaveScriptAts()
     End Sub
 
     Private Sub LoadToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadToolStripMenuItem.Click
@@ -433,20 +432,20 @@ Partial Public Class Actor_Toolkit
 
         ' The tour script is replaced without a save prompt.
         If IsTourLoaded() Then
-            ResetWorkspace2()
+            ResetWorkspace()
             If My.Settings.StartWelcomeWindowWithNewFileButton Then
                 StartupWindow.Show()
             End If
         Else
             If Not ConfirmSaveIfNeeded() Then Exit Sub
-            ResetWorkspace2()
+            ResetWorkspace()
             If My.Settings.StartWelcomeWindowWithNewFileButton Then
                 StartupWindow.Show()
             End If
         End If
     End Sub
 
-    Public Sub ResetWorkspace2()
+    Public Sub ResetWorkspace()
         ' Stop script
         Try
             If _engine IsNot Nothing Then _engine.Stop()
@@ -493,9 +492,8 @@ Partial Public Class Actor_Toolkit
 
                 Try
                     _stage?.HideAllNoRecord()
-                    Dim ag = Form3Agent.Instance
-                    If ag IsNot Nothing AndAlso Not ag.IsDisposed Then
-                        ag.HideAllAgentsNoRecord()
+                    If agent IsNot Nothing AndAlso Not agent.IsDisposed Then
+                        agent.HideAllAgentsNoRecord()
                     End If
                 Catch
                 End Try
@@ -719,7 +717,7 @@ Partial Public Class Actor_Toolkit
 
     End Sub
 
-    Private Sub ToolStripDropDownButton1_Click(sender As Object, e As EventArgs) Handles Modules.Click
+    Private Sub Modules_Click(sender As Object, e As EventArgs) Handles Modules.Click
 
     End Sub
 

@@ -26,7 +26,7 @@ Partial Public Class Actor_Toolkit
 
     Private ReadOnly _runner As ScriptRunner
     Private _pendingScript As String
-    Private _pendingStage As Object
+    Private _pendingStage As ActorStage
     Private _pendingAgent As Form3Agent
 
     Public Sub New()
@@ -36,9 +36,9 @@ Partial Public Class Actor_Toolkit
 
     Public Function GetSelectedAgentScriptName() As String
         Try
-            Dim toolkit = Form3Agent.Instance
-            If toolkit IsNot Nothing AndAlso Not toolkit.IsDisposed Then
-                Return toolkit.GetSelectedAgentScriptName()
+            Dim agentWindow = Form3Agent.Instance
+            If agentWindow IsNot Nothing AndAlso Not agentWindow.IsDisposed Then
+                Return agentWindow.GetSelectedAgentScriptName()
             End If
         Catch
         End Try
@@ -58,7 +58,7 @@ Partial Public Class Actor_Toolkit
         DelayTimer.Stop()
 
         Try
-            _runner.RunHybrid(DirectCast(_pendingStage, ActorStage), _pendingAgent, _pendingScript)
+            _runner.RunHybrid(_pendingStage, _pendingAgent, _pendingScript)
         Catch ex As Exception
             ' Errors from Stop are swallowed so the original script error is still the one shown.
             Try
@@ -240,9 +240,9 @@ Partial Public Class Actor_Toolkit
         End Try
 
         Try
-            Dim a3 = Form3Agent.Instance
-            If a3 IsNot Nothing AndAlso Not a3.IsDisposed Then
-                a3.HideAllAgentsNoRecord()
+            Dim agentWindow = Form3Agent.Instance
+            If agentWindow IsNot Nothing AndAlso Not agentWindow.IsDisposed Then
+                agentWindow.HideAllAgentsNoRecord()
             End If
         Catch
         End Try
@@ -449,12 +449,12 @@ Partial Public Class Actor_Toolkit
         _scriptForm.Show()
         _scriptForm.Location = New System.Drawing.Point(0, 352)
 
-        Dim a3f As New Form3Agent()
-        a3f.MdiParent = Me
+        Dim agentWindow As New Form3Agent()
+        agentWindow.MdiParent = Me
         ' ScriptUI is assigned before Show.
-        a3f.ScriptUI = _scriptForm
-        a3f.Show()
-        a3f.Location = New System.Drawing.Point(0, 0)
+        agentWindow.ScriptUI = _scriptForm
+        agentWindow.Show()
+        agentWindow.Location = New System.Drawing.Point(0, 0)
 
         AddHandler _scriptForm.TextBox1.TextChanged, Sub(s, ev) Me.UpdateTitleCounts()
 
@@ -489,7 +489,7 @@ Partial Public Class Actor_Toolkit
             End Try
         End If
 
-        If My.Settings.EnableGuideOnStartup = True Then
+        If My.Settings.EnableGuideOnStartup Then
             Try
                 GuideWindow.Show()
             Catch ex As Exception
@@ -498,7 +498,7 @@ Partial Public Class Actor_Toolkit
         End If
 
 
-        If My.Settings.DisableActorWindowByDefault = True Then
+        If My.Settings.DisableActorWindowByDefault Then
             Try
                 Me.SoftHideActor()
             Catch ex As Exception

@@ -32,12 +32,12 @@ Partial Public Class Actor_Toolkit
                 OpenChildForm(Of ScreenEffects)()
             Case "Desktop Actor"
                 Try
-                    Dim PetForm As New PetForm
-                    PetForm.ShowInTaskbar = True
-                    PetForm.TopMost = True
-                    PetForm.Show()
-                    PetForm.BringToFront()
-                    PetForm.Activate()
+                    Dim petWindow As New PetForm
+                    petWindow.ShowInTaskbar = True
+                    petWindow.TopMost = True
+                    petWindow.Show()
+                    petWindow.BringToFront()
+                    petWindow.Activate()
                 Catch
                 End Try
             Case "Transparency Color..."
@@ -337,14 +337,14 @@ Partial Public Class Actor_Toolkit
         Dim child As Form = Me.ActiveMdiChild
         If child Is Nothing Then Exit Sub
 
-        Dim a As Control = FindControlRecursive(child, "FrontierActorControl1")
-        If a Is Nothing Then Exit Sub
+        Dim actorCtrl As Control = FindControlRecursive(child, "FrontierActorControl1")
+        If actorCtrl Is Nothing Then Exit Sub
 
-        Dim ac As FrontierUtopia.FrontierActorControl = TryCast(a, FrontierUtopia.FrontierActorControl)
-        If ac IsNot Nothing Then
-            ac.StopSpeaking()
+        Dim actor As FrontierUtopia.FrontierActorControl = TryCast(actorCtrl, FrontierUtopia.FrontierActorControl)
+        If actor IsNot Nothing Then
+            actor.StopSpeaking()
         Else
-            InvokeNoArgIfExists(a, "StopSpeaking")
+            InvokeNoArgIfExists(actorCtrl, "StopSpeaking")
         End If
     End Sub
 
@@ -352,16 +352,16 @@ Partial Public Class Actor_Toolkit
         Dim child As Form = Me.ActiveMdiChild
         If child Is Nothing Then Exit Sub
 
-        Dim a As Control = FindControlRecursive(child, "FrontierActorControl1")
-        If a Is Nothing Then Exit Sub
+        Dim actorCtrl As Control = FindControlRecursive(child, "FrontierActorControl1")
+        If actorCtrl Is Nothing Then Exit Sub
 
-        Dim ac As FrontierUtopia.FrontierActorControl = TryCast(a, FrontierUtopia.FrontierActorControl)
-        If ac IsNot Nothing Then
-            ac.StopPlayback()
-            ac.PlayAction(1)
+        Dim actor As FrontierUtopia.FrontierActorControl = TryCast(actorCtrl, FrontierUtopia.FrontierActorControl)
+        If actor IsNot Nothing Then
+            actor.StopPlayback()
+            actor.PlayAction(1)
         Else
-            InvokeNoArgIfExists(a, "StopPlayback")
-            InvokeAction1IfExists(a)
+            InvokeNoArgIfExists(actorCtrl, "StopPlayback")
+            InvokeAction1IfExists(actorCtrl)
         End If
     End Sub
 
@@ -498,12 +498,12 @@ Partial Public Class Actor_Toolkit
 
     Private Sub AsPetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem3.Click
         Try
-            Dim PetForm As New PetForm
-            PetForm.ShowInTaskbar = True
-            PetForm.TopMost = True
-            PetForm.Show()
-            PetForm.BringToFront()
-            PetForm.Activate()
+            Dim petWindow As New PetForm
+            petWindow.ShowInTaskbar = True
+            petWindow.TopMost = True
+            petWindow.Show()
+            petWindow.BringToFront()
+            petWindow.Activate()
         Catch
         End Try
     End Sub

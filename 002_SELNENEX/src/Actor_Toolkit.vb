@@ -70,7 +70,7 @@ Partial Public Class Actor_Toolkit
 
         ' WM_HOTKEY (&H312) arrives when the registered global hotkey is pressed, even while
         ' another application has focus.
-        If m.Msg = WM_HOTKEY Then   ' Code 786
+        If m.Msg = WM_HOTKEY Then
             ' Stop is wrapped so a failure there still lets the pause flag clear and the effects
             ' be killed below.
             Try
@@ -183,7 +183,7 @@ Partial Public Class Actor_Toolkit
         End If
     End Sub
 
-    Private Sub ExitToolsStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click
+    Private Sub ExitToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click
         Me.Close()
     End Sub
 
@@ -236,7 +236,6 @@ Partial Public Class Actor_Toolkit
     End Sub
 #End Region
 
-#Region "TT SELNENEX"
     Private WithEvents MyAgent As AgentObjects.Agent
     Public Sub AddLineToScript(line As String)
         If _scriptForm Is Nothing OrElse _scriptForm.IsDisposed Then
@@ -251,6 +250,5 @@ Partial Public Class Actor_Toolkit
             _scriptForm.Activate()
         End If
     End Sub
-#End Region
 
 End Class
