@@ -509,7 +509,6 @@ Public Class Form3Agent
         SetupShowTellMenu()
         AttachSharedContextMenu()
         TextBox1.Text = My.Settings.SpeakboxDefaultText
-        Exit Sub
 
     End Sub
 
@@ -987,7 +986,7 @@ Public Class Form3Agent
             ' Reset UI so animation list is no longer from the unloaded agent
             AnimationComboBox.Items.Clear()
 
-            ' Optional: also reset char combo back to "no selection"
+            ' Also reset char combo back to "no selection"
             _suppressCharComboEvent = True
             Try
                 CharComboBox.SelectedIndex = -1
@@ -1097,12 +1096,12 @@ Public Class Form3Agent
         Dim tY As Integer = 0
 
         Try
-            lX = CInt(Convert.ToInt32(CallByName(ch, "Left", CallType.Get)))
+            lX = Convert.ToInt32(CallByName(ch, "Left", CallType.Get))
         Catch
         End Try
 
         Try
-            tY = CInt(Convert.ToInt32(CallByName(ch, "Top", CallType.Get)))
+            tY = Convert.ToInt32(CallByName(ch, "Top", CallType.Get))
         Catch
         End Try
 
@@ -1174,7 +1173,7 @@ Public Class Form3Agent
         Try
             Dim sf = Me.ScriptUI
             If sf Is Nothing OrElse sf.IsDisposed Then Return False
-            Return CBool(sf.RecordEnabled)
+            Return sf.RecordEnabled
         Catch
             Return False
         End Try
@@ -1206,9 +1205,9 @@ Public Class Form3Agent
 
         If IO.Directory.Exists(charsDir) Then
             For Each acs In IO.Directory.GetFiles(charsDir, "*.acs")
-                Dim alias1 As String = IO.Path.GetFileNameWithoutExtension(acs)
-                _nameToPath(alias1) = acs
-                CharComboBox.Items.Add(alias1)
+                Dim charName As String = IO.Path.GetFileNameWithoutExtension(acs)
+                _nameToPath(charName) = acs
+                CharComboBox.Items.Add(charName)
             Next
         End If
 
@@ -1360,7 +1359,6 @@ Public Class Form3Agent
         Finally
             _suppressAnimationComboEvent = False
         End Try
-        Exit Sub
     End Sub
 
 
@@ -1611,25 +1609,25 @@ Public Class Form3Agent
         If firstDot <= 0 Then Return False
 
         Dim id As String = line.Substring(0, firstDot).Trim()
-        Dim call1 As String = line.Substring(firstDot + 1).Trim()
+        Dim callText As String = line.Substring(firstDot + 1).Trim()
 
-        If id.Length = 0 OrElse call1.Length = 0 Then Return False
+        If id.Length = 0 OrElse callText.Length = 0 Then Return False
 
-        If Not (call1.Equals("Show", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.Equals("Show()", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.Equals("Hide", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.Equals("Hide()", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.Equals("Stop", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.Equals("Stop()", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("Play(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("Action(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("Speak(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("Think(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("Whisper(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("MoveTo(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("SetSize(", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("TTSModeID", StringComparison.OrdinalIgnoreCase) OrElse
-                call1.StartsWith("GestureAt(", StringComparison.OrdinalIgnoreCase)) Then
+        If Not (callText.Equals("Show", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.Equals("Show()", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.Equals("Hide", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.Equals("Hide()", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.Equals("Stop", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.Equals("Stop()", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("Play(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("Action(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("Speak(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("Think(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("Whisper(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("MoveTo(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("SetSize(", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("TTSModeID", StringComparison.OrdinalIgnoreCase) OrElse
+                callText.StartsWith("GestureAt(", StringComparison.OrdinalIgnoreCase)) Then
             Return False
         End If
 
@@ -1691,8 +1689,8 @@ Public Class Form3Agent
         If firstDot <= 0 Then Exit Sub
 
         Dim id As String = NormalizeId(line.Substring(0, firstDot).Trim())
-        Dim call1 As String = line.Substring(firstDot + 1).Trim()
-        call1 = SelnenexRuntime.ExpandFunctions(call1, Nothing, Nothing, Nothing)
+        Dim callText As String = line.Substring(firstDot + 1).Trim()
+        callText = SelnenexRuntime.ExpandFunctions(callText, Nothing, Nothing, Nothing)
 
         Dim ch = EnsureLoadedById(id)
         If ch Is Nothing Then Exit Sub
@@ -1700,19 +1698,19 @@ Public Class Form3Agent
         SetActiveFromAgentEvent(id, refreshAnimList:=False)
 
         Try
-            If call1.Equals("Show", StringComparison.OrdinalIgnoreCase) OrElse call1.Equals("Show()", StringComparison.OrdinalIgnoreCase) Then
-                Dim r0 = ch.Show(False)
-                WaitForRequest(r0)
+            If callText.Equals("Show", StringComparison.OrdinalIgnoreCase) OrElse callText.Equals("Show()", StringComparison.OrdinalIgnoreCase) Then
+                Dim req = ch.Show(False)
+                WaitForRequest(req)
                 ApplyAgentBehaviorSettings(ch)
                 _visible.Add(id)
                 Exit Sub
             End If
-            If call1.StartsWith("TTSModeID", StringComparison.OrdinalIgnoreCase) Then
+            If callText.StartsWith("TTSModeID", StringComparison.OrdinalIgnoreCase) Then
                 ' The mode id is everything between the first and the last double quote.
-                Dim q1 = call1.IndexOf(""""c)
-                Dim q2 = call1.LastIndexOf(""""c)
+                Dim q1 = callText.IndexOf(""""c)
+                Dim q2 = callText.LastIndexOf(""""c)
                 If q1 >= 0 AndAlso q2 > q1 Then
-                    Dim wantedID As String = call1.Substring(q1 + 1, q2 - q1 - 1)
+                    Dim wantedID As String = callText.Substring(q1 + 1, q2 - q1 - 1)
                     Try
                         ch.TTSModeID = wantedID
                     Catch
@@ -1722,111 +1720,111 @@ Public Class Form3Agent
                 Exit Sub
             End If
 
-            If call1.Equals("Hide", StringComparison.OrdinalIgnoreCase) OrElse call1.Equals("Hide()", StringComparison.OrdinalIgnoreCase) Then
-                Dim r1 = ch.Hide(False)
-                WaitForRequest(r1)
+            If callText.Equals("Hide", StringComparison.OrdinalIgnoreCase) OrElse callText.Equals("Hide()", StringComparison.OrdinalIgnoreCase) Then
+                Dim req = ch.Hide(False)
+                WaitForRequest(req)
                 _visible.Remove(id)
                 Exit Sub
             End If
 
-            If call1.StartsWith("MoveTo(", StringComparison.OrdinalIgnoreCase) Then
+            If callText.StartsWith("MoveTo(", StringComparison.OrdinalIgnoreCase) Then
                 Dim moveX As Integer, moveY As Integer
-                Dim ms As Integer? = Nothing
+                Dim speed As Integer? = Nothing
                 ' Coordinates may be names (LeftX, CenterY and so on) or integers, and are clamped
                 ' like user moves. An unparsable MoveTo does nothing.
-                If TryParseMoveArgsMash(call1, moveX, moveY, ms) Then
+                If TryParseMoveArgsMash(callText, moveX, moveY, speed) Then
                     Dim pC As Point = ClampToScreenTopLeft(moveX, moveY)
                     moveX = pC.X : moveY = pC.Y
 
                     _hasPlaced.Add(id)
 
-                    Dim r2 As Object
-                    If ms.HasValue Then
-                        r2 = ch.MoveTo(CShort(moveX), CShort(moveY), ms.Value)
+                    Dim req As Object
+                    If speed.HasValue Then
+                        req = ch.MoveTo(CShort(moveX), CShort(moveY), speed.Value)
                     Else
-                        r2 = ch.MoveTo(CShort(moveX), CShort(moveY), Type.Missing)
+                        req = ch.MoveTo(CShort(moveX), CShort(moveY), Type.Missing)
                     End If
-                    WaitForRequest(r2)
+                    WaitForRequest(req)
                 End If
                 Exit Sub
             End If
 
             ' Ensure visible before Play/Speak/Think/GestureAt (IDE fields may assume agent is on-camera)
-            If call1.StartsWith("Play(", StringComparison.OrdinalIgnoreCase) OrElse
-               call1.StartsWith("Speak(", StringComparison.OrdinalIgnoreCase) OrElse
-               call1.StartsWith("Think(", StringComparison.OrdinalIgnoreCase) OrElse
-               call1.StartsWith("Whisper(", StringComparison.OrdinalIgnoreCase) OrElse
-               call1.StartsWith("GestureAt(", StringComparison.OrdinalIgnoreCase) Then
+            If callText.StartsWith("Play(", StringComparison.OrdinalIgnoreCase) OrElse
+               callText.StartsWith("Speak(", StringComparison.OrdinalIgnoreCase) OrElse
+               callText.StartsWith("Think(", StringComparison.OrdinalIgnoreCase) OrElse
+               callText.StartsWith("Whisper(", StringComparison.OrdinalIgnoreCase) OrElse
+               callText.StartsWith("GestureAt(", StringComparison.OrdinalIgnoreCase) Then
                 EnsureVisibleForPlaybackIfNeeded(id)
             End If
 
-            If call1.StartsWith("Play(", StringComparison.OrdinalIgnoreCase) Then
-                Dim animName = ExtractQuotedArg(call1)
+            If callText.StartsWith("Play(", StringComparison.OrdinalIgnoreCase) Then
+                Dim animName = ExtractQuotedArg(callText)
                 If animName IsNot Nothing Then
-                    Dim r3 = ch.Play(animName)
-                    WaitForRequest(r3)
+                    Dim req = ch.Play(animName)
+                    WaitForRequest(req)
                 End If
                 Exit Sub
             End If
 
-            If call1.StartsWith("Speak(", StringComparison.OrdinalIgnoreCase) Then
-                Dim args = ExtractQuotedArgs(call1)
+            If callText.StartsWith("Speak(", StringComparison.OrdinalIgnoreCase) Then
+                Dim args = ExtractQuotedArgs(callText)
                 ' With no quoted argument, nothing is spoken. A second argument becomes the
                 ' balloon text.
                 If args.Count = 1 Then
                     Dim txt = SelnenexRuntime.ExpandFunctions(args(0), Nothing, Nothing, Nothing)
-                    Dim r4 = ch.Speak(txt, Nothing)
-                    WaitForRequest(r4)
+                    Dim req = ch.Speak(txt, Nothing)
+                    WaitForRequest(req)
                 ElseIf args.Count >= 2 Then
                     ' Handles Speak("spoken", "written") for captions so overlay matches spoken
                     Dim spokenText As String = SelnenexRuntime.ExpandFunctions(args(0), Nothing, Nothing, Nothing)
                     Dim writtenText As String = SelnenexRuntime.ExpandFunctions(args(1), Nothing, Nothing, Nothing)
-                    Dim r4 = ch.Speak(spokenText, writtenText)
-                    WaitForRequest(r4)
+                    Dim req = ch.Speak(spokenText, writtenText)
+                    WaitForRequest(req)
                 End If
                 Exit Sub
             End If
 
-            If call1.StartsWith("Whisper(", StringComparison.OrdinalIgnoreCase) Then
-                Dim t = ExtractQuotedArg(call1)
+            If callText.StartsWith("Whisper(", StringComparison.OrdinalIgnoreCase) Then
+                Dim t = ExtractQuotedArg(callText)
                 If t IsNot Nothing Then
                     ' Whisper is sent as a Speak with the \Chr="Whisper"\ tag in front.
-                    Dim r5 = ch.Speak("\Chr=""Whisper""\" & t)
-                    WaitForRequest(r5)
+                    Dim req = ch.Speak("\Chr=""Whisper""\" & t)
+                    WaitForRequest(req)
                 End If
                 Exit Sub
             End If
 
-            If call1.StartsWith("Think(", StringComparison.OrdinalIgnoreCase) Then
-                Dim t = ExtractQuotedArg(call1)
+            If callText.StartsWith("Think(", StringComparison.OrdinalIgnoreCase) Then
+                Dim t = ExtractQuotedArg(callText)
                 If t IsNot Nothing Then
-                    Dim r6 = ch.Think(t)
-                    WaitForRequest(r6)
+                    Dim req = ch.Think(t)
+                    WaitForRequest(req)
                 End If
                 Exit Sub
             End If
 
-            If call1.StartsWith("GestureAt(", StringComparison.OrdinalIgnoreCase) Then
+            If callText.StartsWith("GestureAt(", StringComparison.OrdinalIgnoreCase) Then
                 Dim gx As Integer, gy As Integer
                 ' Gesture coordinates are not clamped. A value outside the Short range makes
                 ' CShort throw, and the line ends in the Catch below.
-                If TryParseCoordPair(call1, gx, gy) Then
-                    Dim r7 = ch.GestureAt(CShort(gx), CShort(gy))
-                    WaitForRequest(r7)
+                If TryParseCoordPair(callText, gx, gy) Then
+                    Dim req = ch.GestureAt(CShort(gx), CShort(gy))
+                    WaitForRequest(req)
                 End If
                 Exit Sub
             End If
 
-            If call1.Equals("Stop", StringComparison.OrdinalIgnoreCase) OrElse call1.Equals("Stop()", StringComparison.OrdinalIgnoreCase) Then
+            If callText.Equals("Stop", StringComparison.OrdinalIgnoreCase) OrElse callText.Equals("Stop()", StringComparison.OrdinalIgnoreCase) Then
                 TryStopCharacter(ch)
                 Exit Sub
             End If
 
-            If call1.StartsWith("SetSize(", StringComparison.OrdinalIgnoreCase) Then
-                Dim sagentSize As Integer
+            If callText.StartsWith("SetSize(", StringComparison.OrdinalIgnoreCase) Then
+                Dim sizePercent As Integer
                 ' The value is a percentage of the original size; see ApplyAgentSize.
-                If TryParseOneInt(call1, sagentSize) Then
-                    ApplyAgentSize(sagentSize)
+                If TryParseOneInt(callText, sizePercent) Then
+                    ApplyAgentSize(sizePercent)
                 End If
                 Exit Sub
             End If
@@ -1965,8 +1963,8 @@ Public Class Form3Agent
         Try
             Dim spawn As Point
 
-            ' 2) If this agent has already been involved with the current script,
-            '    treat it as "continue moving" rather than re-spawning from the intro.
+            ' If this agent has already been involved with the current script,
+            ' treat it as "continue moving" rather than re-spawning from the intro.
             If _hasPlaced.Contains(id) AndAlso Not _spawnPending.Contains(id) Then
                 ' Make sure the script knows it's visible at its last position
                 Dim showLine As String = AgentLine(id, "Show()")
@@ -1975,11 +1973,7 @@ Public Class Form3Agent
                 _introducedToScript.Add(id)
 
                 Dim showReq = ch.Show(False)
-                If My.Settings.IdleOn = True Then
-                    ch.IdleOn = True
-                ElseIf My.Settings.IdleOn = False Then
-                    ch.IdleOn = False
-                End If
+                ch.IdleOn = My.Settings.IdleOn
                 WaitForRequest(showReq)
                 _visible.Add(id)
                 Exit Sub
@@ -1987,9 +1981,9 @@ Public Class Form3Agent
 
             spawn = GetDefaultSpawnPoint()
 
-            ' 3) Fresh placement / never seen yet (or previously hidden):
-            '    use the SELNENEX Speaker panel as the spawn reference.
-            '    Point is in screen pixels and geometry matches embedded AgentCtl.
+            ' Fresh placement / never seen yet (or previously hidden):
+            ' use the SELNENEX Speaker panel as the spawn reference.
+            ' Point is in screen pixels and geometry matches embedded AgentCtl.
             Try
                 Dim reqMove = ch.MoveTo(CShort(spawn.X), CShort(spawn.Y), 0) ' ssFast
                 ApplyAgentBehaviorSettings(ch)
@@ -2355,7 +2349,7 @@ Public Class Form3Agent
         PitchLabel.Text = PitchTrackBar.Value.ToString & " Hz"
     End Sub
 
-    Private Sub TrackBar1_Scroll(sender As Object, e As EventArgs) Handles SpeedTrackbar.Scroll
+    Private Sub SpeedTrackbar_Scroll(sender As Object, e As EventArgs) Handles SpeedTrackbar.Scroll
         SpeedLabel.Text = SpeedTrackbar.Value.ToString & " WPM"
     End Sub
 
@@ -2456,9 +2450,6 @@ Public Class Form3Agent
         Catch
         End Try
     End Sub
-
-    '*******************************
-    'Helper Methods for Form1 
 
     Public Function GetActiveAgentId() As String
         ' Current ID string as used in your "Agent_<ID>.…" lines
