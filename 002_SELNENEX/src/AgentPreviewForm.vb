@@ -264,8 +264,6 @@ Public Class AgentPreviewForm
                 Exit Sub
             End If
 
-            Dim selectedAnimation As String = AnimationCombobox.SelectedItem.ToString()
-
             ' StopAll stops every queued request for the character, not only the selected
             ' animation.
             Character.StopAll()

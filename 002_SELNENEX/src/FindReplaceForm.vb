@@ -16,7 +16,7 @@ Public Class FindReplaceForm
         AddHandler Me.btnFindNext.Click, AddressOf Me.OnFindNext
         AddHandler Me.btnReplace.Click, AddressOf Me.OnReplace
         AddHandler Me.btnReplaceAll.Click, AddressOf Me.OnReplaceAll
-        AddHandler btnClose.Click, AddressOf closedialog
+        AddHandler btnClose.Click, AddressOf OnClose
 
         '允许F3
         Me.KeyPreview = True
@@ -155,7 +155,7 @@ Public Class FindReplaceForm
 
     Private Function FindDown(findText As String) As Integer
         Dim text As String = Me._target.Text
-        Dim comparison As StringComparison = CType(If(Me.chkMatchCase.Checked, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase), StringComparison)
+        Dim comparison As StringComparison = If(Me.chkMatchCase.Checked, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
         Dim startIndex As Integer = Me._target.SelectionEnd
 
         If startIndex < 0 Then
@@ -171,7 +171,7 @@ Public Class FindReplaceForm
 
     Private Function FindUp(findText As String) As Integer
         Dim text As String = Me._target.Text
-        Dim comparison As StringComparison = CType(If(Me.chkMatchCase.Checked, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase), StringComparison)
+        Dim comparison As StringComparison = If(Me.chkMatchCase.Checked, StringComparison.Ordinal, StringComparison.OrdinalIgnoreCase)
         ' One before the selection so the current match is skipped. A selection at the start of
         ' the document has nothing before it.
         If Me._target.SelectionStart = 0 Then Return -1
@@ -214,7 +214,7 @@ Public Class FindReplaceForm
         End If
     End Function
 
-    Private Sub closedialog()
+    Private Sub OnClose()
         Me.Close()
     End Sub
 

@@ -8,7 +8,7 @@ Imports System.IO
 Public Class PetForm
 
     ' Drag the actor
-    ' NCHITTEST message code for Windows OS.
+    ' The non-client left-button-down message.
     Const WM_NCLBUTTONDOWN As Integer = &HA1 ' &HA1 is 161
     ''' <summary>
     ''' Sending WM_NCLBUTTONDOWN with HTCAPTION makes Windows treat the press as a title-bar grab,
@@ -27,7 +27,6 @@ Public Class PetForm
 
     ' Menu state
     Private ReadOnly _menu As New ContextMenuStrip()
-    Private ReadOnly _rng As New Random()
     Private _actionIds As Integer() = New Integer(-1) {}
 
     Private Sub PetForm_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -90,7 +89,7 @@ Public Class PetForm
         Catch
             _actionIds = New Integer(-1) {}
         End Try
-        ' Optionally enable/disable the “Animate...” item if no actions
+        ' The “Animate...” item is disabled when there are no actions
         _menu.Items(0).Enabled = (_actionIds.Length > 0)
     End Sub
 

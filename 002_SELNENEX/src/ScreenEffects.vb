@@ -113,8 +113,8 @@ Public Class ScreenEffects
 
     Private Sub AddEffectToScript(effectName As String, duration As Integer)
         Try
-            Dim scriptForm As Form3Agent = Form3Agent.Instance
-            If scriptForm Is Nothing OrElse scriptForm.IsDisposed Then
+            Dim agentWindow As Form3Agent = Form3Agent.Instance
+            If agentWindow Is Nothing OrElse agentWindow.IsDisposed Then
                 MessageBox.Show("Character/Agent window is not open.", "Script Not Found", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Return
             End If
@@ -122,7 +122,7 @@ Public Class ScreenEffects
             ' This produces a script line such as SELNENEX.Effect("confetti", 5000). The effect name
             ' is inserted without escaping quotes.
             Dim line As String = "SELNENEX.Effect(""" & effectName & """, " & duration.ToString() & ")"
-            scriptForm.AppendToScript(line)
+            agentWindow.AppendToScript(line)
         Catch ex As Exception
             MessageBox.Show("Could not add effect to script: " & ex.Message, "Add To Script Failed", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
@@ -198,21 +198,21 @@ Public Class ScreenEffects
         Dim duration As Integer = GetDurationFromBox(FadeTextboxMS, "Fade")
         If duration <> -1 Then
             Try
-                Dim scriptForm As Form3Agent = Form3Agent.Instance
-                If scriptForm Is Nothing OrElse scriptForm.IsDisposed Then
+                Dim agentWindow As Form3Agent = Form3Agent.Instance
+                If agentWindow Is Nothing OrElse agentWindow.IsDisposed Then
                     MessageBox.Show("Character/Agent window is not open.", "Script Not Found", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Return
                 End If
                 ' The hide line is appended before the fade line so it comes first in the script.
                 If HideAllCharsCheckBox.Checked Then
-                    scriptForm.AppendToScript("SELNENEX.HideAllCurrentChar()")
+                    agentWindow.AppendToScript("SELNENEX.HideAllCurrentChar()")
                 End If
-                If PauseEffectCheckBox.Checked = True Then
+                If PauseEffectCheckBox.Checked Then
                     ' The trailing True argument asks the script to pause other actions until the
                     ' fade finishes.
-                    scriptForm.AppendToScript("SELNENEX.Effect(""fade"", " & duration.ToString() & ", True)")
+                    agentWindow.AppendToScript("SELNENEX.Effect(""fade"", " & duration.ToString() & ", True)")
                 Else
-                    scriptForm.AppendToScript("SELNENEX.Effect(""fade"", " & duration.ToString() & ")")
+                    agentWindow.AppendToScript("SELNENEX.Effect(""fade"", " & duration.ToString() & ")")
                 End If
             Catch ex As Exception
                 MessageBox.Show("Could not add fade effect to script: " & ex.Message, "Add To Script Failed", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -220,11 +220,11 @@ Public Class ScreenEffects
         End If
     End Sub
 
-    Private Sub PauseOtherActionsCheckbox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PauseEffectCheckBox.CheckedChanged
+    Private Sub PauseEffectCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PauseEffectCheckBox.CheckedChanged
 
     End Sub
 
-    Private Sub HideAllCurrentUnshownCharsCheckbox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles HideAllCharsCheckBox.CheckedChanged
+    Private Sub HideAllCharsCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles HideAllCharsCheckBox.CheckedChanged
 
     End Sub
 

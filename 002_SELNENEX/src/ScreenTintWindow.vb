@@ -5,9 +5,6 @@ Imports FrontierUtopia
 Imports ScintillaNET
 
 Public Class ScreenTintWindow
-    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    ' 一切的一切： (Tint 层)
-    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
     ' Win32 extended window styles for the overlay
     Private Const WS_EX_TRANSPARENT As Integer = &H20
@@ -39,7 +36,7 @@ Public Class ScreenTintWindow
         BackColor = c
         ' Alpha is clamped to 0..255 first, so 128 gives an opacity of about 0.502 and 300 gives
         ' 1.0.
-        Opacity = CDbl(alpha) / 255.0
+        Opacity = alpha / 255.0
     End Sub
 
     ''' <summary>
@@ -65,9 +62,7 @@ Public Class ScreenTintWindow
     End Property
 
 End Class
-    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-    ' 講談スクリプト的カタチ
-    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+    ' The steps of a script, which ScriptEngine runs.
     Public MustInherit Class ScriptCommand
         Public Property AliasName As String
         ''' <summary>
@@ -154,7 +149,6 @@ End Class
             If Not slot.Visible Then slot.Show()
 
             Try
-                Dim who As String = AliasName
                 Try
                     Dim nm As String = slot.ActorControl.CharacterName
                     If Not String.IsNullOrWhiteSpace(nm) Then
@@ -251,7 +245,7 @@ End Class
                 CallByName(slot.ActorControl, "SetScale", CallType.Method, p)
 
             Catch
-                ' Fallback property names if you ever add them
+                ' Fallback property names
                 Try
                     CallByName(slot.ActorControl, "ScalePercent", CallType.Set, p)
 
@@ -285,12 +279,11 @@ End Class
 
         Public Overrides Function Start(stage As ActorStage, engine As ScriptEngine) As Boolean
             ' Always resolve Agent host and execute the line (with wait-before).
-            Dim host = _agentForm
             ' Both a missing window and an unrecognized line stop the script with an exception
             ' instead of skipping the step.
-            If host Is Nothing OrElse host.IsDisposed Then Throw New Exception("Agent window is not open.")
+            If _agentForm Is Nothing OrElse _agentForm.IsDisposed Then Throw New Exception("Agent window is not open.")
 
-            If Not host.TryExecuteScriptLineWait(AgentLine) Then
+            If Not _agentForm.TryExecuteScriptLineWait(AgentLine) Then
                 Throw New Exception("Unrecognized Agent line: " + AgentLine)
             End If
 

@@ -62,13 +62,13 @@ Public Class StartupWindow
                 Exit Sub
             End If
 
-            Dim yourFormInstance As New MUSHTest()
-            yourFormInstance.MdiParent = My.Forms.Actor_Toolkit
-            yourFormInstance.Show()
+            Dim MACEApp As New MUSHTest()
+            MACEApp.MdiParent = My.Forms.Actor_Toolkit
+            MACEApp.Show()
 
             ' The child form is shown before ace.exe is launched into it. Me.Close runs only if
             ' the launch returns without throwing.
-            yourFormInstance.LaunchAceDocked(acePath)
+            MACEApp.LaunchAceDocked(acePath)
             Me.Close()
         Catch ex As Exception
             MsgBox("Could not launch MACE: " & ex.Message)
@@ -267,33 +267,33 @@ Public Class StartupWindow
             CheckBox1.Checked = Not My.Settings.EnableWelcomeWindow
 
             Dim tips As New List(Of String) From {
-                "That SELNENEX automatically creates a backup copy of the script" & Chr(13) & Chr(10) &
+                "That SELNENEX automatically creates a backup copy of the script" & vbCrLf &
                 "you are working on?",
-                "That you can open the auto-recovery folder from Settings" & Chr(13) & Chr(10) &
+                "That you can open the auto-recovery folder from Settings" & vbCrLf &
                 "if you need to recover an older script?",
-                "That SELNENEX can load both Microsoft Agent and Microsoft Actor" & Chr(13) & Chr(10) &
+                "That SELNENEX can load both Microsoft Agent and Microsoft Actor" & vbCrLf &
                 "characters?",
-                "That SELNENEX supports MASH scripts by converting them into" & Chr(13) & Chr(10) &
+                "That SELNENEX supports MASH scripts by converting them into" & vbCrLf &
                 "SELNENEX-compatible script commands?",
-                "That modules can add extra tools to SELNENEX without changing" & Chr(13) & Chr(10) &
+                "That modules can add extra tools to SELNENEX without changing" & vbCrLf &
                 "the main program?",
-                "That you can use the Background tool to create fullscreen" & Chr(13) & Chr(10) &
+                "That you can use the Background tool to create fullscreen" & vbCrLf &
                 "color or image backgrounds for scripts?",
-                "That SELNENEX can use WAV files with character speech for" & Chr(13) & Chr(10) &
+                "That SELNENEX can use WAV files with character speech for" & vbCrLf &
                 "lip-sync style playback?",
-                "That the script repair tool can fix some broken line breaks" & Chr(13) & Chr(10) &
+                "That the script repair tool can fix some broken line breaks" & vbCrLf &
                 "and missing parentheses?",
-                "That SELNENEX can remember recently opened scripts so you can" & Chr(13) & Chr(10) &
+                "That SELNENEX can remember recently opened scripts so you can" & vbCrLf &
                 "get back to work faster?",
-                "That SELNENEX includes tools inspired by MASH, but supports newer" & Chr(13) & Chr(10) &
+                "That SELNENEX includes tools inspired by MASH, but supports newer" & vbCrLf &
                 "features and character formats?",
-                "That you can use speech tags like whisper, pitch, speed, and" & Chr(13) & Chr(10) &
+                "That you can use speech tags like whisper, pitch, speed, and" & vbCrLf &
                 "pause inside character speech?",
-                "That SELNENEX stores user modules in your AppData Roaming folder" & Chr(13) & Chr(10) &
+                "That SELNENEX stores user modules in your AppData Roaming folder" & vbCrLf &
                 "so they can be updated without admin rights?",
-                "That scripts are usually very small, so auto-recovery can keep" & Chr(13) & Chr(10) &
+                "That scripts are usually very small, so auto-recovery can keep" & vbCrLf &
                 "many backups without using much path?",
-                "That SELNENEX can run scripts silently when an ATS file is opened" & Chr(13) & Chr(10) &
+                "That SELNENEX can run scripts silently when an ATS file is opened" & vbCrLf &
                 "directly from Windows?"
             }
 
