@@ -64,8 +64,8 @@ Public Module AgentScriptState
         Try
             ' Status is read by late binding, so any object whose Status converts to an integer
             ' works. An unreadable status counts as finished.
-            Dim st0 As Integer = Convert.ToInt32(CallByName(req, "Status", CallType.Get))
-            If st0 = 1 OrElse st0 = 0 OrElse st0 = 3 Then
+            Dim status As Integer = Convert.ToInt32(CallByName(req, "Status", CallType.Get))
+            If status = 1 OrElse status = 0 OrElse status = 3 Then
                 Exit Sub
             End If
         Catch
@@ -80,9 +80,9 @@ Public Module AgentScriptState
             Application.DoEvents()
             Threading.Thread.Sleep(1)
             Try
-                Dim st As Integer = Convert.ToInt32(CallByName(req, "Status", CallType.Get))
+                Dim status As Integer = Convert.ToInt32(CallByName(req, "Status", CallType.Get))
                 ' Completed (1), Idle (0), or Paused (3)
-                finished = (st = 1 OrElse st = 0 OrElse st = 3)
+                finished = (status = 1 OrElse status = 0 OrElse status = 3)
             Catch
                 ' protect against races / disposal
                 finished = True

@@ -24,41 +24,41 @@ Public Class Form3
         If Not Directory.Exists(actorsFolder) Then Exit Sub
         For Each f In Directory.GetFiles(actorsFolder)
             Dim ext As String = Path.GetExtension(f).ToLowerInvariant()
-            Dim alias1 As String = Path.GetFileNameWithoutExtension(f)
-            If (ext = ".act" OrElse ext = ".ani") AndAlso Not ActorListBox.Items.Contains(alias1) Then
-                ActorListBox.Items.Add(alias1)
+            Dim aliasName As String = Path.GetFileNameWithoutExtension(f)
+            If (ext = ".act" OrElse ext = ".ani") AndAlso Not ActorListBox.Items.Contains(aliasName) Then
+                ActorListBox.Items.Add(aliasName)
             End If
         Next
     End Sub
 
-    Private Sub Record(alias1 As String, body As String)
-        If _stage.ShouldRecord.Invoke() Then _stage.AppendScriptLine.Invoke("Actor_" & alias1 & "." & body)
+    Private Sub Record(aliasName As String, body As String)
+        If _stage.ShouldRecord.Invoke() Then _stage.AppendScriptLine.Invoke("Actor_" & aliasName & "." & body)
     End Sub
 
     Private Sub ShowButton_Click(sender As Object, e As EventArgs) Handles ShowButton.Click
-        Dim alias1 = TryCast(ActorListBox.SelectedItem, String)
-        If alias1 Is Nothing Then Exit Sub
-        Record(alias1, "Show()")
-        _stage.EnsureActorLoaded(alias1)
-        Dim slot = _stage.Resolve(alias1)
+        Dim aliasName = TryCast(ActorListBox.SelectedItem, String)
+        If aliasName Is Nothing Then Exit Sub
+        Record(aliasName, "Show()")
+        _stage.EnsureActorLoaded(aliasName)
+        Dim slot = _stage.Resolve(aliasName)
         If Not slot.Visible Then slot.Show()
         slot.ActorControl.ShowActor()
     End Sub
 
     Private Sub HideButton_Click(sender As Object, e As EventArgs) Handles HideButton.Click
-        Dim alias1 = TryCast(ActorListBox.SelectedItem, String)
-        If alias1 Is Nothing Then Exit Sub
-        Record(alias1, "Hide()")
-        _stage.EnsureActorLoaded(alias1)
-        _stage.Resolve(alias1).ActorControl.HideActor()
+        Dim aliasName = TryCast(ActorListBox.SelectedItem, String)
+        If aliasName Is Nothing Then Exit Sub
+        Record(aliasName, "Hide()")
+        _stage.EnsureActorLoaded(aliasName)
+        _stage.Resolve(aliasName).ActorControl.HideActor()
     End Sub
 
     Private Sub SpeakButton_Click(sender As Object, e As EventArgs) Handles SpeakButton.Click
-        Dim alias1 = TryCast(ActorListBox.SelectedItem, String)
-        If alias1 Is Nothing Then Exit Sub
-        Record(alias1, "Speak(""" & SpeakTextBox.Text.Replace("""", """""") & """)")
-        _stage.EnsureActorLoaded(alias1)
-        Dim slot = _stage.Resolve(alias1)
+        Dim aliasName = TryCast(ActorListBox.SelectedItem, String)
+        If aliasName Is Nothing Then Exit Sub
+        Record(aliasName, "Speak(""" & SpeakTextBox.Text.Replace("""", """""") & """)")
+        _stage.EnsureActorLoaded(aliasName)
+        Dim slot = _stage.Resolve(aliasName)
         If Not slot.Visible Then slot.Show()
         slot.ActorControl.Speak(SpeakTextBox.Text, 5000)
     End Sub

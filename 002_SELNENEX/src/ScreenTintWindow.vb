@@ -185,8 +185,8 @@ End Class
                 autoIdle = slot.ActorControl.AutoIdleEnabled
             Catch
             End Try
-            ' The flag passed is the inverse of AutoIdleEnabled. If reading it throws, autoIdle
-            ' stays True and False is passed.
+            ' The returnToIdle value passed is the inverse of AutoIdleEnabled. If reading it
+            ' throws, autoIdle stays True and False is passed.
             engine.WaitForAction(slot.ActorControl, ActionId, Not autoIdle, 15000)
             slot.ActorControl.PlayAction(ActionId)
             Return False

@@ -123,13 +123,13 @@ Public Class ScriptEngine
         _endWait()
     End Sub
 
-    ''' <summary>Ends when the actor reports actionId finished; flag True then returns it to its idle action.</summary>
-    Public Sub WaitForAction(actor As FrontierActorControl, actionId As Integer, flag As Boolean, timeoutMs As Integer)
+    ''' <summary>Ends when the actor reports actionId finished; returnToIdle True then returns it to its idle action.</summary>
+    Public Sub WaitForAction(actor As FrontierActorControl, actionId As Integer, returnToIdle As Boolean, timeoutMs As Integer)
         Dim h As FrontierActorControl.ActionCompletedEventHandler =
             Sub(s, id)
                 If id <> actionId Then Return
                 EndWait()
-                If flag Then actor.PlayAction(IdleActionId)
+                If returnToIdle Then actor.PlayAction(IdleActionId)
             End Sub
         AddHandler actor.ActionCompleted, h
         BeginWait(timeoutMs, Sub() RemoveHandler actor.ActionCompleted, h)

@@ -24,28 +24,28 @@ Public Class ScriptParser
 
         Dim m = CallRx.Match(line)
         If m.Success Then
-            Dim a = m.Groups(1).Value
+            Dim aliasName = m.Groups(1).Value
             Dim args = m.Groups(3).Value.Trim()
-            Dim n As Integer() = If(IntsRx.IsMatch(args), args.Split(","c).Select(Function(s) Integer.Parse(s.Trim())).ToArray(), New Integer() {})
+            Dim numbers As Integer() = If(IntsRx.IsMatch(args), args.Split(","c).Select(Function(s) Integer.Parse(s.Trim())).ToArray(), New Integer() {})
             Select Case m.Groups(2).Value.ToLowerInvariant()
                 Case "show"
-                    If args = "" Then Return New ShowActorCommand() With {.AliasName = a}
+                    If args = "" Then Return New ShowActorCommand() With {.AliasName = aliasName}
                 Case "hide"
-                    If args = "" Then Return New HideActorCommand() With {.AliasName = a}
+                    If args = "" Then Return New HideActorCommand() With {.AliasName = aliasName}
                 Case "bind"
-                    If n.Length = 1 Then Return New BindSlotCommand() With {.AliasName = a, .SlotId = n(0)}
+                    If numbers.Length = 1 Then Return New BindSlotCommand() With {.AliasName = aliasName, .SlotId = numbers(0)}
                 Case "play"
-                    If n.Length = 1 Then Return New PlayActionCommand() With {.AliasName = a, .ActionId = n(0)}
+                    If numbers.Length = 1 Then Return New PlayActionCommand() With {.AliasName = aliasName, .ActionId = numbers(0)}
                 Case "setscale"
-                    If n.Length = 1 Then Return New SetScaleCommand() With {.AliasName = a, .Percent = n(0)}
+                    If numbers.Length = 1 Then Return New SetScaleCommand() With {.AliasName = aliasName, .Percent = numbers(0)}
                 Case "moveto"
-                    If n.Length = 2 Then Return New MoveToCommand() With {.AliasName = a, .X = n(0), .Y = n(1)}
-                    If n.Length = 3 Then Return New MoveToCommand() With {.AliasName = a, .X = n(0), .Y = n(1), .DurationMs = n(2)}
+                    If numbers.Length = 2 Then Return New MoveToCommand() With {.AliasName = aliasName, .X = numbers(0), .Y = numbers(1)}
+                    If numbers.Length = 3 Then Return New MoveToCommand() With {.AliasName = aliasName, .X = numbers(0), .Y = numbers(1), .DurationMs = numbers(2)}
                 Case "speak"
-                    Dim s = SpeakRx.Match(args)
-                    If s.Success Then
-                        Dim cmd As New SpeakCommand() With {.AliasName = a, .Text = s.Groups(1).Value.Replace("""""", """")}
-                        If s.Groups(2).Success Then cmd.DurationMs = Integer.Parse(s.Groups(2).Value)
+                    Dim speakMatch = SpeakRx.Match(args)
+                    If speakMatch.Success Then
+                        Dim cmd As New SpeakCommand() With {.AliasName = aliasName, .Text = speakMatch.Groups(1).Value.Replace("""""", """")}
+                        If speakMatch.Groups(2).Success Then cmd.DurationMs = Integer.Parse(speakMatch.Groups(2).Value)
                         Return cmd
                     End If
             End Select

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Bridge between the script text and the existing script parser/engine.
-''' It keeps backward compatibility with the original actor-only pipeline,
-''' while adding a compatibility layer for background and audio commands.
+''' Turns script text into commands and plays them on a ScriptEngine: Background, SoundEffect,
+''' ScreenEffect, SELNENEX and Agent_ lines become their own commands, and actor lines go through
+''' the actor parser.
 ''' </summary>
 Public Class ScriptRunner
 
@@ -198,17 +198,17 @@ Public Class ScriptRunner
         End Try
     End Sub
     Private Shared Function ParseBackgroundCommand(line As String) As BackgroundCommand
-        Dim l = line.Trim()
+        Dim trimmed = line.Trim()
 
-        If l.StartsWith("Background.Color(", StringComparison.OrdinalIgnoreCase) Then
-            Return New BackgroundCommand() With {.CommandType = "color", .Value = ExtractSingleStringArg(l)}
+        If trimmed.StartsWith("Background.Color(", StringComparison.OrdinalIgnoreCase) Then
+            Return New BackgroundCommand() With {.CommandType = "color", .Value = ExtractSingleStringArg(trimmed)}
         End If
 
-        If l.StartsWith("Background.Image(", StringComparison.OrdinalIgnoreCase) Then
-            Return New BackgroundCommand() With {.CommandType = "image", .Value = ExtractSingleStringArg(l)}
+        If trimmed.StartsWith("Background.Image(", StringComparison.OrdinalIgnoreCase) Then
+            Return New BackgroundCommand() With {.CommandType = "image", .Value = ExtractSingleStringArg(trimmed)}
         End If
 
-        If l.Equals("Background.Clear()", StringComparison.OrdinalIgnoreCase) Then
+        If trimmed.Equals("Background.Clear()", StringComparison.OrdinalIgnoreCase) Then
             Return New BackgroundCommand() With {.CommandType = "clear", .Value = String.Empty}
         End If
 
