@@ -168,6 +168,18 @@ Public Class PlayingTests
     End Sub
 
     <Fact>
+    Public Sub StopScriptWhileNothingPlaysLeavesTheNextAgentRequestWaitedFor()
+        AddAgentCharacter()
+        Dim script = String.Join(vbLf, {"Agent_Sample.MoveTo(210, 160, 2000)", A & "Show()", A & "Speak(""After the move"", 300)"})
+        Play(script, Function() BalloonShows("After the move"))
+        PumpUntil(Function() Not BalloonShows("After the move"), 5000)
+        Item(_toolkit, "BtnStopScript").PerformClick()
+        Dim played = Stopwatch.StartNew()
+        Assert.Empty(Play(script, Function() BalloonShows("After the move")))
+        Assert.True(played.ElapsedMilliseconds >= 2000, "the actor line ran before the Agent request ended")
+    End Sub
+
+    <Fact>
     Public Sub StopScriptEndsARunningBackdrop()
         SetUpCylaLia()
         Play("Background.Color(""Navy"")", Function() Backdrops().Any())

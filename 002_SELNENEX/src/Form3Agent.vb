@@ -1022,7 +1022,7 @@ Public Class Form3Agent
     ''' </summary>
     Public Sub StopAllAgentsNoRecord()
         Try
-            _cancelWait = True
+            _cancelWait = _waitingReq IsNot Nothing
             _waitingDone = True
             _waitingReq = Nothing
             For Each kvp In loaded
