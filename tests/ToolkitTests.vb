@@ -263,6 +263,21 @@ Public Class ToolkitTests
     End Sub
 
     <Fact>
+    Public Sub CtrlASelectsTheWholeScriptWithTheCaretAfterItsLastLine()
+        Dim toolkit As Actor_Toolkit = Nothing
+        Try
+            StartToolkit(toolkit)
+            Dim box = FocusedEditor(toolkit)
+            box.Text = "Actor_A.Show()" & vbCrLf & "Actor_A.Hide()" & vbCrLf
+            box.Select(box.TextLength, 0)
+            Press(box, Keys.Control Or Keys.A)
+            Assert.Equal(box.Text, box.SelectedText)
+        Finally
+            CloseToolkit(toolkit)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CopyAndPasteExchangeThePlainTextAtTheCaretAlsoAfterAnUndo()
         Dim toolkit As Actor_Toolkit = Nothing
         Try

@@ -83,6 +83,12 @@ Namespace Global.ScintillaNET
             Me.Select(Math.Min(caret, anchor), Math.Abs(caret - anchor))
         End Sub
 
+        ' Selects the whole text from any caret: Mono's TextBox.SelectAll selects nothing and moves the
+        ' caret to the start when the caret is at the end of a text that ends in a line break.
+        Public Shadows Sub SelectAll()
+            Me.Select(0, TextLength)
+        End Sub
+
         Public Sub GotoPosition(position As Integer)
             Me.Select(position, 0)
             ScrollToCaret()
