@@ -263,13 +263,19 @@ Public Class ToolkitTests
     End Sub
 
     <Fact>
-    Public Sub CtrlASelectsTheWholeScriptWithTheCaretAfterItsLastLine()
+    Public Sub CtrlASelectsTheWholeScriptWithTheCaretAfterItsLastLineOrWhereAClickPutIt()
         Dim toolkit As Actor_Toolkit = Nothing
         Try
             StartToolkit(toolkit)
             Dim box = FocusedEditor(toolkit)
-            box.Text = "Actor_A.Show()" & vbCrLf & "Actor_A.Hide()" & vbCrLf
-            box.Select(box.TextLength, 0)
+            TypeChars(box, "Actor_A.Show()" & vbCr & "Actor_A.Hide()" & vbCr)
+            Press(box, Keys.Control Or Keys.A)
+            Assert.Equal(box.Text, box.SelectedText)
+            ' A left click on the first line, as the mouse gives it.
+            For Each click In {(&H201, 1), (&H202, 0)}
+                GetType(Control).GetMethod("WndProc", Flags).Invoke(box, {Message.Create(box.Handle, click.Item1, New IntPtr(click.Item2), New IntPtr(5 << 16 Or 20))})
+            Next
+            Assert.Equal("", box.SelectedText)
             Press(box, Keys.Control Or Keys.A)
             Assert.Equal(box.Text, box.SelectedText)
         Finally

@@ -84,8 +84,10 @@ Namespace Global.ScintillaNET
         End Sub
 
         ' Selects the whole text from any caret: Mono's TextBox.SelectAll selects nothing and moves the
-        ' caret to the start when the caret is at the end of a text that ends in a line break.
+        ' caret to the start when the caret is at the end of a text that ends in a line break, and
+        ' after a click its Select selects nothing while it holds the length of an earlier Select.
         Public Shadows Sub SelectAll()
+            DeselectAll()
             Me.Select(0, TextLength)
         End Sub
 
